@@ -140,7 +140,7 @@ Partial Public Class AgentUtilities
     End Function
 
     Function GetFileExtension(ByVal FileName As String) As String
-        GetFileExtension = Path.GetExtension(FileName)
+        GetFileExtension = IO.Path.GetExtension(FileName)
     End Function
 
     Sub populateoutlookexpr(ByRef obj As Object)

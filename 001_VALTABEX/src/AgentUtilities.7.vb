@@ -1,4 +1,4 @@
-Imports Interop.AgentObjects
+Imports AgentObjects
 Imports Microsoft.Win32
 Imports Microsoft.VisualBasic
 Imports Ionic.Utils.Zip

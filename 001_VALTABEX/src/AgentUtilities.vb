@@ -15,7 +15,7 @@ Partial Public Class AgentUtilities
     Dim merge_array(,) As String
     Dim msoutlk() As Object = New String() {"Full Name", "Address", "City", "State", "ZipCode", "Country", "Phone", "Mobile Number"}
     Dim outlkexpr() As Object = New String() {"Name", "EMail Id", "Home Phone", "Mobile No", "HomeCity", "Office", "Company"}
-    Public constr As String = get_cnstr("provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & GetAppPath() & "BMA.mdb;Persist Security Info=True;Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER")
+    Public constr As String = cnstr("provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & GetAppPath() & "BMA.mdb;Persist Security Info=True;Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER")
     Public Connection As System.Data.OleDb.OleDbConnection = New System.Data.OleDb.OleDbConnection(constr)
 
 
@@ -231,7 +231,7 @@ Partial Public Class AgentUtilities
         End If
 
 
-        constr = get_cnstr(conststr)
+        constr = cnstr(conststr)
         exlaccesscon = New System.Data.OleDb.OleDbConnection(constr)
     End Sub
 
