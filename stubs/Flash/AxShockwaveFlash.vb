@@ -5,7 +5,7 @@
 Imports System.IO
 Imports System.Text.RegularExpressions
 
-Namespace AxShockwaveFlashObjects
+Namespace Global.AxShockwaveFlashObjects
 
     Public Class _IShockwaveFlashEvents_FSCommandEvent
         Public command As String

@@ -4,7 +4,7 @@
 Imports System.Security.Cryptography
 Imports System.Text
 
-Namespace ZalroviaLicense
+Namespace Global.ZalroviaLicense
     Public Class FingerPrint
         Public Shared Function Value(ByVal key As String) As String
             Dim machineId As String = ""
