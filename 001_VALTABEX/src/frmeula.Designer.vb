@@ -32,6 +32,7 @@ Partial Class frmeula
         Me.txtagreement.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
         Me.txtagreement.Size = New System.Drawing.Size(500, 268)
         Me.txtagreement.TabIndex = 0
+        Me.txtagreement.TabStop = False
         Me.txtagreement.Text = "END USER LICENCE AGREEMENT" & vbCrLf & vbCrLf & _
             "This software is licensed, not sold. The evaluation copy may be used for a limited number of runs to judge whether it suits your needs; after that it must be registered to go on working." & vbCrLf & vbCrLf & _
             "You may not copy, modify, reverse engineer or pass on the software, nor remove or get round its evaluation and registration checks." & vbCrLf & vbCrLf & _

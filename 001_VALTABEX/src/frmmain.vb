@@ -328,6 +328,13 @@ Public Class frmmain
             Dim ts As Double
             ts = 600000 'milliseconds(10 MINUTES = 600000 milliseconds )
             setbackcolor(Me)
+            ' Mono stacks the MDI client area over the controls placed before it; raising them
+            ' again in their own order keeps them visible.
+            Dim ctls(Controls.Count - 1) As Control
+            Controls.CopyTo(ctls, 0)
+            For i As Integer = ctls.Length - 1 To 0 Step -1
+                If Not TypeOf ctls(i) Is MdiClient Then ctls(i).BringToFront()
+            Next
 
             ' An empty CPID value clears the label instead of showing "CPID:" alone.
             val = regis.ReadINI("SETTINGS", "CPID", GetAppPath() & "\settings.ini")
