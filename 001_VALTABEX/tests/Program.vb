@@ -1,5 +1,7 @@
 Imports System.Reflection
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs one job of the program in a process of its own, started from this folder the way the
 ''' program is started (mono, this folder as its start-up path, the test run's display and
