@@ -7,7 +7,6 @@ Public Class frmeula
     Private Sub btnaccept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnaccept.Click
         checktrial(True)
         If Times > 0 Then
-            evaluation = True
             Me.Hide()
             frmmain.Show()
         Else
