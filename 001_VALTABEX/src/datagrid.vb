@@ -21,4 +21,12 @@ Public Class datagrid
         End If
         MyBase.OnMouseClick(e)
     End Sub
+    ' Draws the check-all box at the cell's top left corner and keeps its region for the click test.
+    Protected Overrides Sub Paint(ByVal graphics As Graphics, ByVal clipBounds As Rectangle, ByVal cellBounds As Rectangle, ByVal rowIndex As Integer, ByVal dataGridViewElementState As DataGridViewElementStates, ByVal value As Object, ByVal formattedValue As Object, ByVal errorText As String, ByVal cellStyle As DataGridViewCellStyle, ByVal advancedBorderStyle As DataGridViewAdvancedBorderStyle, ByVal paintParts As DataGridViewPaintParts)
+        MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, dataGridViewElementState, value, formattedValue, errorText, cellStyle, advancedBorderStyle, paintParts)
+        Dim state As VisualStyles.CheckBoxState = IIf(m_checkAll, VisualStyles.CheckBoxState.CheckedNormal, VisualStyles.CheckBoxState.UncheckedNormal)
+        Dim box As Size = CheckBoxRenderer.GetGlyphSize(graphics, state)
+        CheckBoxRegion = New Rectangle(cellBounds.Location, New Size(box.Width + 4, box.Height + 4))
+        CheckBoxRenderer.DrawCheckBox(graphics, New Point(cellBounds.X + 2, cellBounds.Y + 2), state)
+    End Sub
 End Class
