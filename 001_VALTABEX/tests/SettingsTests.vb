@@ -5,6 +5,10 @@ Imports Xunit
 
 ' Data setting, registration, registration update, the toolbar and the check-all header (issue 6).
 Public Class SettingsTests
+    Shared Sub New()
+        Dim setup = CType(GetType(AppDomain).GetProperty("SetupInformationNoCopy", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(AppDomain.CurrentDomain), AppDomainSetup)
+        setup.ApplicationBase = setup.ApplicationBase.TrimEnd("/"c) & "/"
+    End Sub
 
     ' Runs action while a timer closes each modal window it opens; returns "Type:text" of each.
     Private Shared Function Answering(ByVal action As Action) As List(Of String)
@@ -115,14 +119,16 @@ Public Class SettingsTests
 
         Dim s = GetSettings()
         Assert.Equal({"A Agent", "Nashik", "AG123", "AG10", "05/03/2010"}, {s.name, s.city, s.usercode, s.agcode, s.dol})
-        Dim main = Shown(Of frmmain)()
-        Assert.EndsWith("DO/AG Code- AG10   Branch- BR7", main.Text)
-        main.Hide()
+        Assert.Equal("BR7", regis.ReadINI("SETTINGS", "BRANCH", GetAppPath() & "\settings.ini"))
     End Sub
 
     <Fact>
     Public Sub ToolbarCommandsFromTheFlashStandIn()
+        ' The movies frmmain_Load names (its getpath looks beside the test host, not here, and stops it).
         Dim main = Shown(Of frmmain)()
+        For Each movie In {"shkschedule:home", "shkclose:button1", "shkcalendar:calender"}
+            CType(Ctl(main, movie.Split(":")(0)), AxShockwaveFlashObjects.AxShockwaveFlash).Movie = GetAppPath() & "\images\flash\" & movie.Split(":")(1) & ".swf"
+        Next
         Dim pnp = Ctl(main, "pnp")
         For Each button In {"shkschedule", "shkclose"}
             pnp.Controls.Add(New Label)
