@@ -82,7 +82,8 @@ Partial Public Class AgentUtilities
 
     Sub addforms(ByVal frm As Object)
 
-        frm.MdiParent = frmmain
+        ' No MdiParent: the view lives in pnp, and Mono keeps an MDI child showing after pnp's
+        ' Controls.Clear (home, close and the next view then leave the old one on screen).
         frm.FormBorderStyle = Windows.Forms.FormBorderStyle.None
         If frmmain.pnp.Controls.Count > 0 Then
             frmmain.pnp.Controls.Clear()
