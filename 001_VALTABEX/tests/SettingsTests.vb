@@ -1,16 +1,12 @@
 Imports System.Net
 Imports System.Net.Sockets
-Imports System.Windows.Forms
-Imports Xunit
+Imports VALTABEX.My
 
-' Data setting, registration, registration update, the toolbar and the check-all header (issue 6).
+''' <summary>Issue 6: data setting, registration, registration update, the toolbar and the check-all
+''' header. Each job runs in a process of the program's kind (see Program).</summary>
 Public Class SettingsTests
-    Shared Sub New()
-        Dim setup = CType(GetType(AppDomain).GetProperty("SetupInformationNoCopy", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(AppDomain.CurrentDomain), AppDomainSetup)
-        setup.ApplicationBase = setup.ApplicationBase.TrimEnd("/"c) & "/"
-    End Sub
 
-    ' Runs action while a timer closes each modal window it opens; returns "Type:text" of each.
+    ''' <summary>Runs action while a timer closes each modal window it opens; returns "Type:text" of each.</summary>
     Private Shared Function Answering(ByVal action As Action) As List(Of String)
         Dim seen As New List(Of String)
         Dim t As New Timer With {.Interval = 100}
@@ -29,47 +25,58 @@ Public Class SettingsTests
         Return seen
     End Function
 
-    Private Shared Function Shown(Of T As {Form, New})() As T
-        Dim f As New T
-        f.Show()
-        Application.DoEvents()
-        Return f
-    End Function
-
-    Private Shared Function Ctl(ByVal f As Control, ByVal name As String) As Control
-        Return f.Controls.Find(name, True)(0)
-    End Function
-
+    ''' <summary>A click on a toolbar movie, as the user gives it.</summary>
     Private Shared Sub Click(ByVal c As Control)
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
     <Fact>
     Public Sub DataSettingWritesTheDbPathRowThatConfiguredataReads()
-        Dim lic = IO.Path.Combine(IO.Path.GetTempPath(), "LIC.mdb")
-        Dim setup = Shown(Of frmmsgsetup)()
-        Ctl(setup, "txtpath").Text = lic
-        Ctl(setup, "cmbds").Text = "Excel"
-        Ctl(setup, "txtpwd").Text = "pw1"
-        Assert.Equal({"MessageBoxForm:Data Setting Saved !"}, Answering(Sub() CType(Ctl(setup, "btnsave"), Button).PerformClick()))
+        RunJob("SettingsTests.DataSetting")
+    End Sub
 
+    Public Shared Sub DataSetting()
+        SetDbPath()
+        Dim lic = MakeAgentFile()
+        Dim main = MyProject.Forms.frmmain
+        main.Show()
+        Pump()
+        Assert.Equal({"MessageBoxForm:Please Configure Data Setting !"}, Answering(Sub() main.Button2.PerformClick()))
+        Click(main.shksend_msg)
+        Dim setup = CType(main.pnp.Controls(0), frmmsgsetup)
+        setup.txtpath.Text = lic
+        setup.cmbds.Text = "Excel"
+        setup.txtpwd.Text = "pw1"
+        Assert.Equal({"MessageBoxForm:Data Setting Saved !"}, Answering(Sub() setup.btnsave.PerformClick()))
+
+        ' Both gates of the list views now pass.
         Assert.Equal("", New AgentUtilities().configuredata("A"))
-        Assert.Equal(lic, path)
-        Assert.Equal("Excel", modedynamic)
-        Assert.Equal("pw1", pwddynamic)
+        Assert.True(IO.File.Exists(path))
+        Assert.Equal({lic, "Excel", "pw1"}, {path, modedynamic, pwddynamic})
 
         ' Shown again when opened; an empty path is refused and the row stays.
-        Dim again = Shown(Of frmmsgsetup)()
-        Assert.Equal({lic, "Excel", "pw1"}, {Ctl(again, "txtpath").Text, Ctl(again, "cmbds").Text, Ctl(again, "txtpwd").Text})
-        Ctl(again, "txtpath").Text = " "
-        Assert.Equal({"MessageBoxForm:Please Select Agent Data File !"}, Answering(Sub() CType(Ctl(again, "btnsave"), Button).PerformClick()))
+        Click(main.shksend_msg)
+        Dim again = CType(main.pnp.Controls(0), frmmsgsetup)
+        Assert.Equal({lic, "Excel", "pw1"}, {again.txtpath.Text, again.cmbds.Text, again.txtpwd.Text})
+        again.txtpath.Text = " "
+        Assert.Equal({"MessageBoxForm:Please Select Agent Data File !"}, Answering(Sub() again.btnsave.PerformClick()))
         path = ""
         Assert.Equal("", New AgentUtilities().configuredata("A"))
         Assert.Equal(lic, path)
+
+        ' The agency list fills on the next start.
+        Dim nextstart As New frmmain
+        nextstart.Show()
+        Pump()
+        Assert.Equal(4, nextstart.ComboBox1.Items.Count)
     End Sub
 
     <Fact>
     Public Sub RegistrationIsRefusedByTheLicenceServer()
+        RunJob("SettingsTests.Registration")
+    End Sub
+
+    Public Shared Sub Registration()
         ' A loopback listener in the place of the licence server stand-in: it answers False.
         Dim server As New TcpListener(IPAddress.Loopback, 0)
         server.Start()
@@ -84,59 +91,71 @@ Public Class SettingsTests
                                                      w.Flush()
                                                  End Using
                                              End Sub)
-        Dim proxy = WebRequest.DefaultWebProxy
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & CType(server.LocalEndpoint, IPEndPoint).Port)
         Dim ini = GetAppPath() & "settings.ini"
         IO.File.Delete(ini)
-        Try
-            Dim reg = Shown(Of frmregistration)()
-            Ctl(reg, "txtname").Text = "A Agent"
-            Dim register = CType(Ctl(reg, "btnregister"), Button)
-            Assert.Equal({"MessageBoxForm:Please Enter User Code !"}, Answering(Sub() register.PerformClick()))
-            Assert.Empty(asked)
+        MyProject.Forms.frmevaluate.Show()
+        MyProject.Forms.frmevaluate.btnregister.PerformClick()
+        Dim reg = MyProject.Forms.frmregistration
+        Assert.True(reg.Visible)
+        reg.txtname.Text = "A Agent"
+        Assert.Equal({"MessageBoxForm:Please Enter User Code !"}, Answering(Sub() reg.btnregister.PerformClick()))
+        Assert.Empty(asked)
 
-            Ctl(reg, "txtusercode").Text = "AG123"
-            Assert.Equal({"MessageBoxForm:User Code is not valid !"}, Answering(Sub() register.PerformClick()))
-            Assert.True(serve.Wait(5000))
-            Assert.Contains("IsValidUserCode.aspx?UserCode=AG123,", asked.Single())
-            Assert.False(IO.File.Exists(ini))
-            Assert.True(reg.Visible)
-        Finally
-            WebRequest.DefaultWebProxy = proxy
-            server.Stop()
-        End Try
+        reg.txtusercode.Text = "AG123"
+        Assert.Equal({"MessageBoxForm:User Code is not valid !"}, Answering(Sub() reg.btnregister.PerformClick()))
+        Assert.True(serve.Wait(5000))
+        Assert.Contains("IsValidUserCode.aspx?UserCode=AG123,", asked.Single())
+        Assert.False(IO.File.Exists(ini))
+        Assert.True(reg.Visible)
+        Assert.False(MyProject.Forms.frmmain.Visible)
+        server.Stop()
     End Sub
 
     <Fact>
     Public Sub RegistrationUpdateRoundTripsSettingsIni()
+        RunJob("SettingsTests.RegistrationUpdate")
+    End Sub
+
+    Public Shared Sub RegistrationUpdate()
         SaveSettings(version, "A Agent", "1 Road", "", "", "Pune", "411001", "MH", "Female", "05/03/2010", "020", "9800000000", "a@b.in", "AG123", "", "", "W", "D1", "BR7", "AG9")
-        Dim upd = Shown(Of frmregistrationupdate)()
+        Dim main = MyProject.Forms.frmmain
+        main.Show()
+        Pump()
+        Click(main.shkreg_form)
+        Dim upd = CType(main.pnp.Controls(0), frmregistrationupdate)
         Assert.Equal({"A Agent", "Pune", "Female", "05/03/2010", "AG123", "AG9", "BR7"},
-                     {"txtname", "txtcity", "cmbsex", "dtpdol", "txtusercode", "txtagcode", "txtbranch"}.Select(Function(n) Ctl(upd, n).Text).ToArray())
-        Ctl(upd, "txtcity").Text = "Nashik"
-        Ctl(upd, "txtagcode").Text = "AG10"
-        Assert.Equal({"MessageBoxForm:Registration Details Updated !"}, Answering(Sub() CType(Ctl(upd, "btnupdate"), Button).PerformClick()))
+                     {upd.txtname.Text, upd.txtcity.Text, upd.cmbsex.Text, upd.dtpdol.Text, upd.txtusercode.Text, upd.txtagcode.Text, upd.txtbranch.Text})
+        Assert.True(upd.txtusercode.ReadOnly)
+        upd.txtcity.Text = "Nashik"
+        upd.txtagcode.Text = "AG10"
+        Assert.Equal({"MessageBoxForm:Registration Details Updated !"}, Answering(Sub() upd.btnupdate.PerformClick()))
 
         Dim s = GetSettings()
         Assert.Equal({"A Agent", "Nashik", "AG123", "AG10", "05/03/2010"}, {s.name, s.city, s.usercode, s.agcode, s.dol})
-        Assert.Equal("BR7", regis.ReadINI("SETTINGS", "BRANCH", GetAppPath() & "\settings.ini"))
+        Dim nextstart As New frmmain
+        nextstart.Show()
+        Pump()
+        Assert.EndsWith("DO/AG Code- AG10   Branch- BR7", nextstart.Text)
     End Sub
 
     <Fact>
     Public Sub ToolbarCommandsFromTheFlashStandIn()
-        ' The movies frmmain_Load names (its getpath looks beside the test host, not here, and stops it).
-        Dim main = Shown(Of frmmain)()
-        For Each movie In {"shkschedule:home", "shkclose:button1", "shkcalendar:calender"}
-            CType(Ctl(main, movie.Split(":")(0)), AxShockwaveFlashObjects.AxShockwaveFlash).Movie = GetAppPath() & "\images\flash\" & movie.Split(":")(1) & ".swf"
+        Assert.DoesNotContain(Returned, RunJob("SettingsTests.Toolbar"))
+    End Sub
+
+    Public Shared Sub Toolbar()
+        Dim main = MyProject.Forms.frmmain
+        main.Show()
+        Pump()
+        For Each movie In {main.shkschedule, main.shkclose}
+            Click(main.shkreg_form)
+            Assert.Equal(1, main.pnp.Controls.Count)
+            Click(movie)
+            Assert.Equal(0, main.pnp.Controls.Count)
         Next
-        Dim pnp = Ctl(main, "pnp")
-        For Each button In {"shkschedule", "shkclose"}
-            pnp.Controls.Add(New Label)
-            Click(Ctl(main, button))
-            Assert.Equal(0, pnp.Controls.Count)
-        Next
-        Assert.Equal({"frmcalc:"}, Answering(Sub() Click(Ctl(main, "shkcalendar"))).Select(Function(x) x.Split(":")(0) & ":").ToArray())
-        main.Hide()
+        Assert.Equal({"frmcalc"}, Answering(Sub() Click(main.shkcalendar)).Select(Function(x) x.Split(":"c)(0)))
+        Click(main.shkexit)
     End Sub
 
     <Fact>
