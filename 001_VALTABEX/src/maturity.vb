@@ -1,0 +1,19 @@
+''' <summary>
+''' Maturities between From and To (template 4).
+''' </summary>
+Public Class maturity
+    Dim cl As New AgentUtilities
+
+    Private Sub maturity_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Opens on the rest of the current month.
+        dtpfrom.Value = Date.Today
+        dtpto.Value = MonthLastDay(Date.Today)
+        btnshow_Click(sender, e)
+    End Sub
+
+    Private Sub btnshow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnshow.Click
+        fromduedate = Format(dtpfrom.Value, "dd/MM/yyyy")
+        toduedate = Format(dtpto.Value, "dd/MM/yyyy")
+        cl.showlist(DataGridView1, lblrecords, cl.getlistdata(4))
+    End Sub
+End Class
