@@ -46,6 +46,9 @@ Namespace Global.System.Data.OleDb
                 End Select
                 i += 1
             End While
+            ' Jet takes ORDER BY before "UNION (SELECT ...)"; SQLite takes it after the last SELECT, unbracketed.
+            Dim u As RegularExpressions.Match = RegularExpressions.Regex.Match(sb.ToString(), "\s+order\s+by\s+([^()']+?)\s+union\s+\((select\b.*)\)\s*$", RegularExpressions.RegexOptions.IgnoreCase Or RegularExpressions.RegexOptions.Singleline)
+            If u.Success Then Return sb.ToString(0, u.Index) & " union " & u.Groups(2).Value & " order by " & u.Groups(1).Value
             Return sb.ToString()
         End Function
 
