@@ -25,3 +25,17 @@ CREATE TABLE TEMPLATE (
     Condition       TEXT,
     Flag            TEXT
 );
+
+-- The templates the list views run (gettemplatedata_preview): AdditionalInfo names the tables of
+-- the agent data file; TemplatePath and OptionalPWD are taken from the configured DbPath row.
+INSERT INTO TEMPLATE (TemplateID, TemplateName, TemplateDS, AdditionalInfo, MobileField, REMOVEDUPLICATE, Flag) VALUES
+    (1, 'Premium Due', 'Access', 'policies,client', 'MobileNo', 'False', 'A'),
+    (2, 'Premium Outstanding', 'Access', 'policies,client', 'MobileNo', 'False', 'A'),
+    (3, 'SB List', 'Access', 'policies,client,sb', 'MobileNo', 'False', 'A'),
+    (4, 'Maturity', 'Access', 'policies,client', 'MobileNo', 'False', 'A'),
+    (5, 'Lapsed', 'Access', 'policies,client', 'MobileNo', 'False', 'A'),
+    (6, 'Anniversary', 'Access', 'client', 'MobileNo', 'False', 'A'),
+    (7, 'Birthday', 'Access', 'client', 'MobileNo', 'False', 'A'),
+    (8, 'Other Investment', 'Access', 'OTHINVEST', 'TELNO', 'False', 'A'),
+    (9, 'Client List', 'Access', 'client', 'MobileNo', 'False', 'A'),
+    (31, 'Multiple Due', 'Access', 'policies,client,family,multipledue', 'MOBILENO', 'False', 'A');
