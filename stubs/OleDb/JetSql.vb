@@ -46,10 +46,12 @@ Namespace Global.System.Data.OleDb
                 End Select
                 i += 1
             End While
+            ' Jet's '+' after trim(...) joins text, as '||' does.
+            Dim out As String = RegularExpressions.Regex.Replace(sb.ToString(), "(trim\((?:[^()']|\([^()']*\))*\))\s*\+", "$1 ||", RegularExpressions.RegexOptions.IgnoreCase)
             ' Jet takes ORDER BY before "UNION (SELECT ...)"; SQLite takes it after the last SELECT, unbracketed.
-            Dim u As RegularExpressions.Match = RegularExpressions.Regex.Match(sb.ToString(), "\s+order\s+by\s+([^()']+?)\s+union\s+\((select\b.*)\)\s*$", RegularExpressions.RegexOptions.IgnoreCase Or RegularExpressions.RegexOptions.Singleline)
-            If u.Success Then Return sb.ToString(0, u.Index) & " union " & u.Groups(2).Value & " order by " & u.Groups(1).Value
-            Return sb.ToString()
+            Dim u As RegularExpressions.Match = RegularExpressions.Regex.Match(out, "\s+order\s+by\s+([^()']+?)\s+union\s+\((select\b.*)\)\s*$", RegularExpressions.RegexOptions.IgnoreCase Or RegularExpressions.RegexOptions.Singleline)
+            If u.Success Then Return out.Substring(0, u.Index) & " union " & u.Groups(2).Value & " order by " & u.Groups(1).Value
+            Return out
         End Function
 
         Friend Shared Sub RegisterFunctions()
