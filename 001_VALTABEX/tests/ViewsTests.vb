@@ -68,6 +68,7 @@ Public Class ViewsTests
                 "('1005','1','1','AG2','814',10,30000,1500,'Y'," & D(T.AddDays(-200)) & ",'2045-01-01 00:00:00',null,null,'N','F')," &
                 "('1006','1','2','AG1','814',10,30000,1100,'Y'," & D(T.AddYears(-4)) & ",'2045-01-01 00:00:00',null,null,'N','F')," &
                 "('1009','1','1','AG1','814',10,30000,1000,'Y','2030-03-20 00:00:00','2045-01-01 00:00:00',null,null,'D','F');" &
+                "update POLICIES set ADVPREM='2030-07-10 00:00:00' where POLICY_NO='1002';" &
                 "insert into SB values ('1001','2031-03-15 00:00:00',5000),('1003','2031-06-20 00:00:00',20000),('1002','2033-04-10 00:00:00',8000);" &
                 "insert into LOAN values ('1001',20000,'2030-03-15 00:00:00',900),('1003',50000,'2030-09-01 00:00:00',2250),('1002',10000,'2031-01-10 00:00:00',450);" &
                 "insert into OTHINVEST (NAME,TELNO,I_TYPE,FDNO,COMPNAME,DOM,AMTDEP,MATAMT) values ('ASHA RAO','9800000001','FD','FD1','BANK A','2031-05-01 00:00:00',10000,12000)," &
@@ -183,6 +184,8 @@ Public Class ViewsTests
         Dim dv As DataView = Show(Open(main.Button1), #1/1/2030#, #12/31/2030#)
         dv.RowFilter = "policy_no = '1002'"
         Assert.Equal({"10/04/2030", "10/07/2030", "10/10/2030"}, Col(dv, "duedate").Select(Function(s) CDate(s).ToString("dd/MM/yyyy")).ToArray())
+        ' Premiums paid in advance (due on or before ADVPREM) are marked.
+        Assert.Equal({"900 (A)", "900 (A)", "900"}, Col(dv, "premium"))
     End Sub
 
     Public Shared Sub AgencyFilter()
