@@ -19,42 +19,68 @@ Public Class StartTests
         Assert.True(ev.IsDisposed)
     End Sub
 
-    ''' <summary>Accepting uses one trial run: while runs remain the main window opens, otherwise
-    ''' the user is told the evaluation is over. This machine's trial state decides which.</summary>
-    <Fact>
-    Public Sub EvaluateShowsTheAgreementAndAcceptRunsTheTrialCheck()
-        RunJob("StartTests.EvaluateAccept")
+    ''' <summary>Accepting uses one trial run: from a fresh trial the main window opens; with no runs
+    ''' left the user is told the evaluation is over. The trial state that the job sets, it puts back.</summary>
+    <Theory>
+    <InlineData("fresh")>
+    <InlineData("used up")>
+    Public Sub EvaluateShowsTheAgreementAndAcceptRunsTheTrialCheck(ByVal trial As String)
+        RunJob("StartTests.EvaluateAccept", """" & trial & """")
     End Sub
 
-    Public Shared Sub EvaluateAccept()
-        checktrial()
-        Dim before As Integer = Times
-        Dim ev As frmevaluate = MyProject.Forms.frmevaluate
-        ev.Show()
-        ev.btnevaluate.PerformClick()
-        Dim eula As frmeula = MyProject.Forms.frmeula
-        Assert.False(ev.Visible)
-        Assert.True(eula.Visible)
-        Assert.Contains("LICENCE AGREEMENT", eula.txtagreement.Text)
-        Dim told As String = Nothing
-        Dim closer As New Timer With {.Interval = 200}
-        AddHandler closer.Tick, Sub()
-                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-                                        If f.GetType().Name = "MessageBoxForm" Then told = f.Text : f.Close()
-                                    Next
-                                End Sub
-        closer.Start()
-        eula.btnaccept.PerformClick()
-        closer.Stop()
-        If before > 1 Then
-            Assert.Equal(before - 1, Times)
-            Assert.True(MyProject.Forms.frmmain.Visible)
-            Assert.Null(told)
-        Else
-            Assert.Equal(0, Times)
-            Assert.Equal(Company, told)
-            Assert.True(ev.Visible)
-        End If
+    Public Shared Sub EvaluateAccept(ByVal trial As String)
+        Dim file As String = GetTheWindowsDirectory() + "\mscomct1"
+        Dim title As String = MyProject.Application.Info.Title
+        Dim settings As String = "Software\VB and VBA Program Settings\" & title
+        Dim hadSettings As Boolean = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(settings) IsNot Nothing
+        Dim savedFile() As Byte = If(IO.File.Exists(file), IO.File.ReadAllBytes(file), Nothing)
+        Dim savedSettings(,) As String = GetAllSettings(title, "Trial")
+        Dim clear = Sub()
+                        IO.File.Delete(file)
+                        If GetAllSettings(title, "Trial") IsNot Nothing Then DeleteSetting(title, "Trial")
+                    End Sub
+        Try
+            clear()
+            If trial = "used up" Then
+                readwrite("w", file, XORStr("0"))
+                SaveSetting(title, "Trial", "Times", XORStr("0"))
+            End If
+            checktrial()
+            Dim before As Integer = Times
+            Dim ev As frmevaluate = MyProject.Forms.frmevaluate
+            ev.Show()
+            ev.btnevaluate.PerformClick()
+            Dim eula As frmeula = MyProject.Forms.frmeula
+            Assert.False(ev.Visible)
+            Assert.True(eula.Visible)
+            Assert.Contains("LICENCE AGREEMENT", eula.txtagreement.Text)
+            Dim told As String = Nothing
+            Dim closer As New Timer With {.Interval = 200}
+            AddHandler closer.Tick, Sub()
+                                        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                            If f.GetType().Name = "MessageBoxForm" Then told = f.Text : f.Close()
+                                        Next
+                                    End Sub
+            closer.Start()
+            eula.btnaccept.PerformClick()
+            closer.Stop()
+            If trial = "fresh" Then
+                Assert.Equal(before - 1, Times)
+                Assert.True(MyProject.Forms.frmmain.Visible)
+                Assert.Null(told)
+            Else
+                Assert.Equal(0, Times)
+                Assert.Equal(Company, told)
+                Assert.True(ev.Visible)
+            End If
+        Finally
+            clear()
+            If savedFile IsNot Nothing Then IO.File.WriteAllBytes(file, savedFile)
+            For i As Integer = 0 To If(savedSettings Is Nothing, -1, savedSettings.GetUpperBound(0))
+                SaveSetting(title, "Trial", savedSettings(i, 0), savedSettings(i, 1))
+            Next
+            If Not hadSettings Then Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(settings, False)
+        End Try
     End Sub
 
     <Fact>
