@@ -48,9 +48,9 @@ Namespace Global.System.Data.OleDb
             End While
             ' Jet's '+' after trim(...) joins text, as '||' does.
             Dim out As String = RegularExpressions.Regex.Replace(sb.ToString(), "(trim\((?:[^()']|\([^()']*\))*\))\s*\+", "$1 ||", RegularExpressions.RegexOptions.IgnoreCase)
-            ' Jet takes ORDER BY before "UNION (SELECT ...)"; SQLite takes it after the last SELECT, unbracketed.
-            Dim u As RegularExpressions.Match = RegularExpressions.Regex.Match(out, "\s+order\s+by\s+([^()']+?)\s+union\s+\((select\b.*)\)\s*$", RegularExpressions.RegexOptions.IgnoreCase Or RegularExpressions.RegexOptions.Singleline)
-            If u.Success Then Return out.Substring(0, u.Index) & " union " & u.Groups(2).Value & " order by " & u.Groups(1).Value
+            ' Jet takes "UNION (SELECT ...)"; SQLite takes the SELECT unbracketed.
+            Dim u As RegularExpressions.Match = RegularExpressions.Regex.Match(out, "\s+union\s+\((select\b.*)\)", RegularExpressions.RegexOptions.IgnoreCase Or RegularExpressions.RegexOptions.Singleline)
+            If u.Success Then Return out.Substring(0, u.Index) & " union " & u.Groups(1).Value & out.Substring(u.Index + u.Length)
             Return out
         End Function
 

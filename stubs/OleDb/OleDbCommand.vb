@@ -116,6 +116,7 @@ Namespace Global.System.Data.OleDb
         ''' <summary>The SQLite command for this command's text on its (open) connection.</summary>
         Private Function Prepared() As SqliteCommand
             If _connection Is Nothing OrElse _connection.State <> ConnectionState.Open Then Throw New InvalidOperationException("ExecuteReader requires an open and available Connection.")
+            If _connection.Reader IsNot Nothing AndAlso Not _connection.Reader.IsClosed Then Throw New InvalidOperationException("There is already an open DataReader associated with this Connection which must be closed first.")
             _inner.Connection = _connection.Inner
             _inner.CommandText = If(_commandType = CommandType.StoredProcedure, "SELECT * FROM [" & _commandText & "]", JetSql.Translate(_commandText))
             Return _inner
@@ -130,11 +131,13 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Shadows Function ExecuteReader() As OleDbDataReader
-            Return New OleDbDataReader(Prepared().ExecuteReader())
+            Return ExecuteReader(CommandBehavior.Default)
         End Function
 
         Public Shadows Function ExecuteReader(ByVal behavior As CommandBehavior) As OleDbDataReader
-            Return New OleDbDataReader(Prepared().ExecuteReader(behavior))
+            Dim rd As New OleDbDataReader(Prepared().ExecuteReader(behavior))
+            _connection.Reader = rd
+            Return rd
         End Function
 
         Protected Overrides Function ExecuteDbDataReader(ByVal behavior As CommandBehavior) As DbDataReader

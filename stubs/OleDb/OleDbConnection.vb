@@ -25,6 +25,8 @@ Namespace Global.System.Data.OleDb
 
         Private _connectionString As String = ""
         Friend Inner As SqliteConnection
+        ' The reader last opened here: as with OleDb, no other command runs until it is closed.
+        Friend Reader As OleDbDataReader
 
         Public Sub New()
         End Sub
@@ -94,6 +96,7 @@ Namespace Global.System.Data.OleDb
                 Inner.Dispose()
                 Inner = Nothing
             End If
+            Reader = Nothing
         End Sub
 
         Public Overrides Sub ChangeDatabase(ByVal databaseName As String)
