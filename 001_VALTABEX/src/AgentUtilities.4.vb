@@ -26,13 +26,13 @@ Partial Public Class AgentUtilities
                 whereclause = "client.perscode=policies.perscode and policies.familycode=client.familycode and policies.pflag<>'D' and cflag<>'D' and policies.PAYMENT <> 'S' and policies.STAT_CD <> 'R' and policies.nextprem is not null and datediff('d',policies.nextprem,'" & toduedate & "') > 180  and datediff('yyyy',policies.nextprem,'" & toduedate & "') < " & lapsedyrs & "  order by policies.NEXTPREM,policies.familycode,policies.perscode asc"
             ElseIf templateid_val = 6 Then
                 probByAgency = "PART_NAME,perscode,familycode,name,mobileno,email,mar_dt"
-                whereclause = "cflag<>'D' and mar_dt is not null and Day(mar_dt) >= Day(Cdate('" & fromduedate & "')) and Day(mar_dt) <= Day(Cdate('" & toduedate & "')) and Month(mar_dt) >= Month(Cdate('" & fromduedate & "')) and Month(mar_dt) <= Month(Cdate('" & toduedate & "')) order by Format(mar_dt,'dd/MM'),familycode,perscode asc"
+                whereclause = "cflag<>'D' and mar_dt is not null and " & daymonthbetween("mar_dt") & " order by Format(mar_dt,'dd/MM'),familycode,perscode asc"
             ElseIf templateid_val = 7 Then
                 probByAgency = "perscode,familycode,name,mobileno,email,dob_a"
-                whereclause = "cflag<>'D' and dob_a is not null and  Day(dob_a) >= Day(Cdate('" & fromduedate & "')) and  Day(dob_a) <= Day(Cdate('" & toduedate & "')) and  Month(dob_a) >= Month(Cdate('" & fromduedate & "')) and  Month(dob_a) <= Month(Cdate('" & toduedate & "')) order by Format(dob_a,'dd/MM'),familycode,perscode asc"
+                whereclause = "cflag<>'D' and dob_a is not null and  " & daymonthbetween("dob_a") & " order by Format(dob_a,'dd/MM'),familycode,perscode asc"
             ElseIf templateid_val = 8 Then 'INVESTMENT
                 probByAgency = "NAME, TELNO as MOBILENO, I_TYPE, FDNO, COMPNAME, DOD, TERM, DOM, AMTDEP, MATAMT"
-                whereclause = "DOM >= Cdate('" & fromduedate & "') AND DOM <= Cdate('" & toduedate & "') order by DOM asc union (select NAME, FAMILY.MOBILENO as TELNO, I_TYPE, FDNO, COMPNAME, DOD, TERM, DOM, AMTDEP, MATAMT from (OTHINVESTFAMILY inner join FAMILY on OTHINVESTFAMILY.FAMILYCODE=FAMILY.FAMILYCODE) inner join CLIENT on OTHINVESTFAMILY.PERSCODE=CLIENT.PERSCODE AND OTHINVESTFAMILY.FAMILYCODE=CLIENT.FAMILYCODE where  MONTH(DOM)=" & Month(Date.Today) & " AND YEAR(DOM)=" & Year(Date.Today) & ")  "
+                whereclause = "DOM >= Cdate('" & fromduedate & "') AND DOM <= Cdate('" & toduedate & "') union (select NAME, FAMILY.MOBILENO as TELNO, I_TYPE, FDNO, COMPNAME, DOD, TERM, DOM, AMTDEP, MATAMT from (OTHINVESTFAMILY inner join FAMILY on OTHINVESTFAMILY.FAMILYCODE=FAMILY.FAMILYCODE) inner join CLIENT on OTHINVESTFAMILY.PERSCODE=CLIENT.PERSCODE AND OTHINVESTFAMILY.FAMILYCODE=CLIENT.FAMILYCODE where  MONTH(DOM)=" & Month(Date.Today) & " AND YEAR(DOM)=" & Year(Date.Today) & ") order by DOM asc"
             ElseIf templateid_val = 9 Then 'CLIENT BDAY
                 probByAgency = "familycode,perscode,name,mobileno"
                 whereclause = ""
@@ -53,10 +53,10 @@ Partial Public Class AgentUtilities
                 whereclause = "(policies.PAYMENT <> 'S') AND (policies.PACODE IS NULL) and (policies.PAYMENT <> 'P') AND (policies.PACODE IS NULL) and (policies.STAT_CD <> 'R') and (policies.STAT_CD <> 'T') and (policies.pflag <> 'D') and datediff('d',policies.nextprem,CDate('" & toduedate & "')) > iif(policies.plan in (153,164,177,190),15,iif(policies.plan in (140,172,173,180,181,187,188,901,191,193,194,197,902),60,180)) order by policies.NEXTPREM,policies.agcode,policies.name asc"
             ElseIf templateid_val = 15 Or templateid_val = 25 Then
                 probByAgency = "name,mobileno"
-                whereclause = "MarriageDate is not null and Day(MarriageDate)>=Day(Cdate('" & fromduedate & "')) and Day(MarriageDate)<=Day(Cdate('" & toduedate & "')) and Month(MarriageDate)>=Month(Cdate('" & fromduedate & "')) and Month(MarriageDate)<=Month(Cdate('" & toduedate & "')) order by Format(MARRIAGEDATE,'dd/MM'),name asc"
+                whereclause = "MarriageDate is not null and " & daymonthbetween("MarriageDate") & " order by Format(MARRIAGEDATE,'dd/MM'),name asc"
             ElseIf templateid_val = 16 Or templateid_val = 26 Then
                 probByAgency = "name,mobileno"
-                whereclause = "DOB is not null and Day(DOB)>=Day(Cdate('" & fromduedate & "')) and Day(DOB)<=Day(Cdate('" & toduedate & "')) and Month(DOB)>=Month(Cdate('" & fromduedate & "')) and Month(DOB)<=Month(Cdate('" & toduedate & "')) order by Format(DOB,'dd/MM'),name asc"
+                whereclause = "DOB is not null and " & daymonthbetween("DOB") & " order by Format(DOB,'dd/MM'),name asc"
             ElseIf templateid_val = 17 Or templateid_val = 27 Then
                 probByAgency = "AGENCY_CD,NAME,TelNo,REN_DT"
                 whereclause = "REN_DT is not null and REN_DT>=Cdate('" & fromduedate & "') and REN_DT<=Cdate('" & toduedate & "') order by REN_DT asc"
@@ -131,6 +131,7 @@ Partial Public Class AgentUtilities
 
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "ZALROVIA MOBILE AGENT")
 
         End Try
 

@@ -46,18 +46,18 @@ Partial Public Class AgentUtilities
                 str1 = "client.perscode=policies.perscode and policies.familycode=client.familycode and policies.pflag<>'D' and cflag<>'D' and policies.PAYMENT <> 'S' and policies.STAT_CD <> 'R' and policies.nextprem is not null and datediff('d',policies.nextprem,'" + toduedate + "') > 180 and datediff('yyyy',policies.nextprem,'" + toduedate + "') < " & lapsedyrs & "  order by policies.NEXTPREM,policies.familycode,policies.perscode asc"
             ElseIf templateid_val = 6 Then
                 str = "'F' & familycode as [Family Code],'P' & perscode as [Pesrson Code],PART_NAME as [Partner Name],name as [Name of Client],mobileno as [MobileNo],Format(mar_dt,'dd/MM') as [Marriage Date]"
-                str1 = "cflag<>'D' and mar_dt is not null and Day(mar_dt)>= Day(Cdate('" + fromduedate + "'))" + " and " + "Day(mar_dt)<= Day(Cdate('" + toduedate + "'))" + " and " + "Month(mar_dt)>= Month(Cdate('" + fromduedate + "'))" + " and " + "Month(mar_dt)<= Month(Cdate('" + toduedate + "')) order by Format(mar_dt,'dd/MM'),familycode,perscode asc"
+                str1 = "cflag<>'D' and mar_dt is not null and " & daymonthbetween("mar_dt") & " order by Format(mar_dt,'dd/MM'),familycode,perscode asc"
             ElseIf templateid_val = 7 Then
                 str = "'F' & familycode as [Family Code],'P' & perscode as [Person Code],name as [Name of Client],mobileno as [MobileNo],Format(dob_a,'dd/MM')  as [Birth Date]"
-                str1 = "cflag<>'D' and dob_a is not null" + " and " + " Day(dob_a) >= Day(Cdate('" + fromduedate + "'))" + " and " + "Day(dob_a) <= Day(Cdate('" + toduedate + "'))" + " and " + " Month(dob_a) >= Month(Cdate('" + fromduedate + "'))" + " and " + "Month(dob_a) <= Month(Cdate('" + toduedate + "'))" + " order by Format(dob_a,'dd/MM'),familycode,perscode asc"
+                str1 = "cflag<>'D' and dob_a is not null" + " and " + " " & daymonthbetween("dob_a") & " order by Format(dob_a,'dd/MM'),familycode,perscode asc"
             ElseIf templateid_val = 8 Then
                 str = "NAME as [Name], TELNO as [TELNO], I_TYPE as [Invest Type], FDNO As [Number], COMPNAME as [Company Name], DOD as [Date of Deposit], TERM as [Term] , DOM as [Maturity Date], AMTDEP  as [Amount Deposited], MATAMT as [Maturity Amount]"
-                str1 = "DOM >= Cdate('" + fromduedate + "') AND DOM <= Cdate('" + toduedate + "') order by DOM asc union " & _
+                str1 = "DOM >= Cdate('" + fromduedate + "') AND DOM <= Cdate('" + toduedate + "') union " & _
                 "(select NAME, FAMILY.MOBILENO as TELNO, I_TYPE, FDNO, COMPNAME, DOD, " & _
                 "TERM, DOM, AMTDEP, MATAMT from (OTHINVESTFAMILY inner join FAMILY on " & _
                 "OTHINVESTFAMILY.FAMILYCODE=FAMILY.FAMILYCODE) inner join CLIENT on " & _
                 "OTHINVESTFAMILY.PERSCODE=CLIENT.PERSCODE AND OTHINVESTFAMILY.FAMILYCODE=CLIENT.FAMILYCODE " & _
-                "where  MONTH(DOM)=" + Month(Date.Today).ToString + " AND YEAR(DOM)=" + Year(Date.Today).ToString + ") "
+                "where  MONTH(DOM)=" + Month(Date.Today).ToString + " AND YEAR(DOM)=" + Year(Date.Today).ToString + ") order by [Maturity Date] asc"
             ElseIf templateid_val = 9 Then
                 str = "'F' & familycode As [Family Code],'P' & perscode as [Person Code],name as [Name of Client],mobileno as [MobileNo]"
                 str1 = ""
@@ -78,12 +78,10 @@ Partial Public Class AgentUtilities
                 str1 = "(policies.PAYMENT <> 'S') AND (policies.PACODE IS NULL) and (policies.PAYMENT <> 'P') AND (policies.PACODE IS NULL) and (policies.STAT_CD <> 'R') and (policies.STAT_CD <> 'T') and (policies.pflag <> 'D') and datediff('d',policies.nextprem,CDate('" + toduedate + "')) > iif(policies.plan in (153,164,177,190),15,iif(policies.plan in (140,172,173,180,181,187,188,901,191,193,194,197,902),60,180)) order by policies.NEXTPREM,policies.agcode,policies.name asc"
             ElseIf templateid_val = 15 Or templateid_val = 25 Then
                 str = "name as [Name of Agent],mobileno as [MobileNo],AGCODE as [Agency Code],Format(MARRIAGEDATE,'dd/MM') as [Marriage Date]"
-                str1 = "MarriageDate is not null and Day(MarriageDate) >= Day(Cdate('" + fromduedate + "')) and" & " " & "Day(MarriageDate) <= Day(Cdate('" + toduedate + "')) and" & _
-               " " & "Month(MarriageDate) >= Month(Cdate('" + fromduedate + "')) and" & " " & "Month(MarriageDate) <= Month(Cdate('" + toduedate + "')) order by Format(MARRIAGEDATE,'dd/MM'),name asc"
+                str1 = "MarriageDate is not null and " & daymonthbetween("MarriageDate") & " order by Format(MARRIAGEDATE,'dd/MM'),name asc"
             ElseIf templateid_val = 16 Or templateid_val = 26 Then
                 str = "name as [Name of Client],mobileno as [MobileNo],AGCODE as [Agency Code],Format(DOB,'dd/MM') as [Birth Date]"
-                str1 = "DOB is not null and Day(DOB) >= Day(Cdate('" + fromduedate + "')) and" & " " & "Day(DOB) <= Day(Cdate('" + toduedate + "')) and" & _
-                 " " & "Month(DOB) >= Month(Cdate('" + fromduedate + "')) and" & " " & "Month(DOB) <= Month(Cdate('" + toduedate + "')) order by Format(DOB,'dd/MM'),name asc"
+                str1 = "DOB is not null and " & daymonthbetween("DOB") & " order by Format(DOB,'dd/MM'),name asc"
             ElseIf templateid_val = 17 Or templateid_val = 27 Then
                 str = "AGENCY_CD as [Agency Code],NAME as [Name],TelNo as [MobileNo],REN_DT as [Renewal Date]"
                 str1 = "REN_DT is not null and REN_DT >= Cdate('" + fromduedate + "') and REN_DT <= Cdate('" + toduedate + "') order by REN_DT asc"
@@ -188,6 +186,7 @@ Partial Public Class AgentUtilities
             End If
             Return typeds
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "ZALROVIA MOBILE AGENT")
         End Try
     End Function
 

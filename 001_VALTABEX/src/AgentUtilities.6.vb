@@ -29,13 +29,13 @@ Partial Public Class AgentUtilities
                 str1 = "client.perscode=policies.perscode and policies.familycode=client.familycode and policies.pflag<>'D' and cflag<>'D' and policies.PAYMENT <> 'S' and policies.STAT_CD <> 'R' and policies.nextprem is not null and datediff('d',policies.nextprem,'" & Module1.toduedate & "') > 180  and datediff('yyyy',policies.nextprem,'" & Module1.toduedate & "') < " & lapsedyrs & "  order by policies.NEXTPREM,policies.familycode,policies.perscode asc"
             ElseIf templateid_val = 6 Then
                 str2 = "PART_NAME,perscode,familycode,name,mobileno,email,mar_dt"
-                str1 = "cflag<>'D' and mar_dt is not null and Day(mar_dt)>=Day(Cdate('" & Module1.fromduedate & "')) and Day(mar_dt)<=Day(Cdate('" & Module1.toduedate & "')) and Month(mar_dt)>=Month(Cdate('" & Module1.fromduedate & "')) and Month(mar_dt)<=Month(Cdate('" & Module1.toduedate & "')) order by Format(mar_dt,'dd/MM'),familycode,perscode asc"
+                str1 = "cflag<>'D' and mar_dt is not null and " & daymonthbetween("mar_dt") & " order by Format(mar_dt,'dd/MM'),familycode,perscode asc"
             ElseIf templateid_val = 7 Then
                 str2 = "perscode,familycode,name,mobileno,email,dob_a"
-                str1 = "cflag<>'D' and dob_a is not null and  Day(dob_a)>=Day(Cdate('" & Module1.fromduedate & "')) and  Day(dob_a)<=Day(Cdate('" & Module1.toduedate & "')) and  Month(dob_a)>=Month(Cdate('" & Module1.fromduedate & "')) and  Month(dob_a)<=Month(Cdate('" & Module1.toduedate & "')) order by Format(dob_a,'dd/MM'),familycode,perscode asc"
+                str1 = "cflag<>'D' and dob_a is not null and  " & daymonthbetween("dob_a") & " order by Format(dob_a,'dd/MM'),familycode,perscode asc"
             ElseIf templateid_val = 8 Then
                 str2 = "NAME, TELNO as MOBILENO, I_TYPE, FDNO, COMPNAME, DOD, TERM, DOM, AMTDEP, MATAMT"
-                str1 = "DOM>=Cdate('" & Module1.fromduedate & "') AND DOM<=Cdate('" & Module1.toduedate & "') order by DOM asc union (select NAME, FAMILY.MOBILENO as TELNO, I_TYPE, FDNO, COMPNAME, DOD, TERM, DOM, AMTDEP, MATAMT from (OTHINVESTFAMILY inner join FAMILY on OTHINVESTFAMILY.FAMILYCODE=FAMILY.FAMILYCODE) inner join CLIENT on OTHINVESTFAMILY.PERSCODE=CLIENT.PERSCODE AND OTHINVESTFAMILY.FAMILYCODE=CLIENT.FAMILYCODE where  MONTH(DOM)=" & Month(Date.Today) & " AND YEAR(DOM)=" & Year(Date.Today) & ") "
+                str1 = "DOM>=Cdate('" & Module1.fromduedate & "') AND DOM<=Cdate('" & Module1.toduedate & "') union (select NAME, FAMILY.MOBILENO as TELNO, I_TYPE, FDNO, COMPNAME, DOD, TERM, DOM, AMTDEP, MATAMT from (OTHINVESTFAMILY inner join FAMILY on OTHINVESTFAMILY.FAMILYCODE=FAMILY.FAMILYCODE) inner join CLIENT on OTHINVESTFAMILY.PERSCODE=CLIENT.PERSCODE AND OTHINVESTFAMILY.FAMILYCODE=CLIENT.FAMILYCODE where  MONTH(DOM)=" & Month(Date.Today) & " AND YEAR(DOM)=" & Year(Date.Today) & ") order by DOM asc"
             ElseIf templateid_val = 9 Then
                 str2 = "familycode,perscode,name,mobileno"
                 str1 = ""
@@ -56,10 +56,10 @@ Partial Public Class AgentUtilities
                 str1 = "(policies.PAYMENT <> 'S') AND (policies.PACODE IS NULL) and (policies.PAYMENT <> 'P') AND (policies.PACODE IS NULL) and (policies.STAT_CD <> 'R') and (policies.STAT_CD <> 'T') and (policies.pflag <> 'D') and datediff('d',policies.nextprem,CDate('" & Module1.toduedate & "')) > iif(policies.plan in (153,164,177,190),15,iif(policies.plan in (140,172,173,180,181,187,188,901,191,193,194,197,902),60,180)) order by policies.NEXTPREM,policies.agcode,policies.name asc"
             ElseIf templateid_val = 15 Or templateid_val = 25 Then
                 str2 = "name,mobileno"
-                str1 = "MarriageDate is not null and Day(MarriageDate)>=Day(Cdate('" & Module1.fromduedate & "')) and Day(MarriageDate)<=day(Cdate('" & Module1.toduedate & "')) and Month(MarriageDate)>=Month(Cdate('" & Module1.fromduedate & "')) and Month(MarriageDate)<=Month(Cdate('" & Module1.toduedate & "')) order by Format(MARRIAGEDATE,'dd/MM'),name asc"
+                str1 = "MarriageDate is not null and " & daymonthbetween("MarriageDate") & " order by Format(MARRIAGEDATE,'dd/MM'),name asc"
             ElseIf templateid_val = 16 Or templateid_val = 26 Then 'dob
                 str2 = "name,mobileno"
-                str1 = "DOB is not null and Day(DOB)>=Day(Cdate('" & Module1.fromduedate & "')) and Day(DOB)<=Day(Cdate('" & Module1.toduedate & "')) and Month(DOB)>=Month(Cdate('" & Module1.fromduedate & "')) and Month(DOB)<=Month(Cdate('" & Module1.toduedate & "')) order by Format(DOB,'dd/MM'),name asc"
+                str1 = "DOB is not null and " & daymonthbetween("DOB") & " order by Format(DOB,'dd/MM'),name asc"
             ElseIf templateid_val = 17 Or templateid_val = 27 Then
                 str2 = "AGENCY_CD,NAME,TelNo,REN_DT"
                 str1 = "REN_DT is not null and REN_DT>=Cdate('" & Module1.fromduedate & "') and REN_DT<=Cdate('" & Module1.toduedate & "') order by REN_DT asc"
@@ -115,6 +115,7 @@ Partial Public Class AgentUtilities
             getcusttemplatedata = pstrmsg
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "ZALROVIA MOBILE AGENT")
         End Try
 
     End Function
@@ -154,6 +155,7 @@ Partial Public Class AgentUtilities
             End If
             getaddbookdata = tmpdt
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "ZALROVIA MOBILE AGENT")
         End Try
     End Function
 End Class

@@ -324,6 +324,16 @@ Module Module1
     End Function
 
     ''' <summary>
+    ''' Jet condition that the day and month of col fall between those of fromduedate and
+    ''' toduedate, across a month or year end: 25/12 to 05/01 takes 28/12 and 02/01.
+    ''' </summary>
+    Public Function daymonthbetween(ByVal col As String) As String
+        Dim f As String = Format(ConvertDate(fromduedate), "MMdd")
+        Dim t As String = Format(ConvertDate(toduedate), "MMdd")
+        Return "(Format(" & col & ",'MMdd') >= '" & f & "' " & IIf(f <= t, "and", "or") & " Format(" & col & ",'MMdd') <= '" & t & "')"
+    End Function
+
+    ''' <summary>
     ''' Computes the late fee on premiums unpaid since FUPDate, as of CalDate. Each overdue
     ''' installment grows by compound interest in 6-month slabs. ValidUpto is the last day on which
     ''' the same figures hold. On any exception the caller gets an empty LATEFEE.
@@ -376,14 +386,13 @@ Module Module1
             End Select
             inst = 0
             amount = 0
-            If Mode <> "M" And Mode <> "E" And caldt > DateAdd("d", 30, duedt) Or (Mode = "M" Or Mode = "E" And ConvertDate(CalDate) > DateAdd("d", 15, duedt)) Or (Plan = "153" Or Plan = "164" Or Plan = "177" Or Plan = "190" And caldt > DateAdd("d", 15, duedt)) Then
+            If Mode <> "M" And Mode <> "E" And caldt > DateAdd("d", 30, duedt) Or ((Mode = "M" Or Mode = "E") And ConvertDate(CalDate) > DateAdd("d", 15, duedt)) Or ((Plan = "153" Or Plan = "164" Or Plan = "177" Or Plan = "190") And caldt > DateAdd("d", 15, duedt)) Then
                 ' One pass per installment that falls due on or before the calculation date. Each
                 ' later installment is overdue for fewer months.
                 Do While duedt <= caldt
                     inst += 1
-                    ' MyDateDiff accepts only dd/MM/yyyy, so CStr(caldt) must produce that pattern
-                    ' for this gap to be computed.
-                    gap = MyDateDiff(CStr(caldt), Format(duedt, "dd/MM/yyyy"))
+                    ' MyDateDiff accepts only dd/MM/yyyy, so both dates are formatted that way.
+                    gap = MyDateDiff(Format(caldt, "dd/MM/yyyy"), Format(duedt, "dd/MM/yyyy"))
                     gapyears = CLng(gap.years)
                     gapmonths = CLng(gap.months)
                     gapdays = CLng(gap.days)
@@ -433,11 +442,13 @@ Module Module1
                 ' Within the grace period one installment is due with no fee. It stays valid for
                 ' 30 days past FUPDate, or 15 days for modes M and E.
                 inst = 1
+                fee.InstallmentsPaid = inst
                 fee.LateFee_val = 0
+                fee.Total = Math.Round(Val(PremAmt), 0)
                 If Mode <> "M" And Mode <> "E" Then
-                    fee.ValidUpto = DateAdd("d", 30, FUPDate)
+                    fee.ValidUpto = DateAdd("d", 30, duedt)
                 ElseIf Mode = "M" Or Mode = "E" Then
-                    fee.ValidUpto = DateAdd("d", 15, FUPDate)
+                    fee.ValidUpto = DateAdd("d", 15, duedt)
                 End If
             End If
             NEWLATEFEE = fee
@@ -1191,6 +1202,7 @@ err:
         regis.WriteINI("SETTINGS", "Tel", phn & "", GetAppPath() & "\settings.ini")
         regis.WriteINI("SETTINGS", "Mobile", mob & "", GetAppPath() & "\settings.ini")
         regis.WriteINI("SETTINGS", "EMail", email & "", GetAppPath() & "\settings.ini")
+        regis.WriteINI("SETTINGS", "SenderID", sid & "", GetAppPath() & "\settings.ini")
         regis.WriteINI("SETTINGS", "UserCode", usercode & "", GetAppPath() & "\settings.ini")
         regis.WriteINI("SETTINGS", "RegCode", regcode, GetAppPath() & "\settings.ini")
         regis.WriteINI("SETTINGS", "Zone", zone, GetAppPath() & "\settings.ini")
@@ -1236,7 +1248,7 @@ err:
     End Sub
     ''' <summary>
     ''' The file is stored in the FTP root as &lt;USERCODE&gt;.ini, with spaces removed from the
-    ''' code. Any exception here ends the whole process through End.
+    ''' code. Any exception here skips the upload.
     ''' </summary>
     Public Sub uploadfile()
         Dim uploadfilename As String
@@ -1250,7 +1262,7 @@ err:
                 End If
             End If
         Catch ex As Exception
-            End
+            Exit Sub
         End Try
 
     End Sub
