@@ -9,7 +9,7 @@ Partial Public Class AgentUtilities
 
         For i As Integer = 0 To ds.Tables(0).Columns.Count - 1
             colname(i, 0) = ds.Tables(0).Columns(i).ColumnName
-            If ds.Tables(0).Columns(i).DataType.Name = "Double" Or ds.Tables(0).Columns(i).DataType.Name = "Integer" Or ds.Tables(0).Columns(i).DataType.Name = "long" Or ds.Tables(0).Columns(i).DataType.Name = "Number" Or ds.Tables(0).Columns(i).DataType.Name = "Int32" Then
+            If ds.Tables(0).Columns(i).DataType.Name = "Double" Or ds.Tables(0).Columns(i).DataType.Name = "Integer" Or ds.Tables(0).Columns(i).DataType.Name = "long" Or ds.Tables(0).Columns(i).DataType.Name = "Number" Or ds.Tables(0).Columns(i).DataType.Name = "Int32" Or ds.Tables(0).Columns(i).DataType.Name = "Int64" Or ds.Tables(0).Columns(i).DataType.Name = "Int16" Or ds.Tables(0).Columns(i).DataType.Name = "Single" Then
                 colname(i, 1) = "Numeric"
             ElseIf ds.Tables(0).Columns(i).DataType.Name = "Decimal" Then
                 colname(i, 1) = "Currency"
@@ -157,16 +157,18 @@ Partial Public Class AgentUtilities
             'Open the file and return a Streamreader. 
             sr = New StreamReader(Input)
             textstr = sr.ReadToEnd()
-            textstr = textstr.Replace(vbCrLf, "/")
-            tbl = textstr.Split("/")
+            textstr = textstr.Replace(vbCrLf, vbLf)
+            tbl = textstr.Split(vbLf)
             sr.Close()
             row = tbl(0).Split(seperator)
             If row.Length > 0 Then
                 ReDim colname(row.Length - 1, 1)
                 For i As Integer = 0 To tbl.Length - 1
+                    ' Blank lines are passed over, and fields past the header's are not typed.
+                    If tbl(i) = "" Then Continue For
                     ' Store current line.
                     data = tbl(i).Split(seperator)
-                    For j As Integer = 0 To data.Length - 1
+                    For j As Integer = 0 To Math.Min(data.Length, row.Length) - 1
                         colname(j, 0) = row(j)
 
                         If IsNumeric(data(j)) Then
@@ -187,6 +189,7 @@ Partial Public Class AgentUtilities
             getcsvcolname = colname
         Catch ex As Exception
             ReDim colname(0, 0)
+            getcsvcolname = colname
         End Try
     End Function
 
@@ -205,8 +208,8 @@ Partial Public Class AgentUtilities
             sr = New StreamReader(Input)
 
             textstr = sr.ReadToEnd()
-            textstr = textstr.Replace(vbCrLf, "/")
-            tbl = textstr.Split("/")
+            textstr = textstr.Replace(vbCrLf, vbLf)
+            tbl = textstr.Split(vbLf)
             sr.Close()
             csvdata = tbl(0)
             headers = csvdata.Split(seperator)
@@ -240,7 +243,7 @@ Partial Public Class AgentUtilities
                 If tem.Length > gvI Then
                     If Not (tem(gvI).Equals("")) Then
                         rowdata(rowIndex, 0) = IIf(tem(gvI).Equals(""), "", tem(gvI))
-                        If tem.Length > 1 And namefield <> "" Then
+                        If tem.Length > k And namefield <> "" Then
                             rowdata(rowIndex, 1) = IIf(tem(k).Equals(""), "", tem(k))
                         End If
                         rowIndex = rowIndex + 1
@@ -250,6 +253,7 @@ Partial Public Class AgentUtilities
             Next
             GetCsvData = rowdata
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "ZALROVIA MOBILE AGENT")
         End Try
 
     End Function
@@ -370,8 +374,9 @@ Partial Public Class AgentUtilities
             End If
             Return colname
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, "ZALROVIA MOBILE AGENT")
         Finally
+            sqlcon.Close()
             ds.Dispose()
 
         End Try
@@ -408,7 +413,7 @@ Partial Public Class AgentUtilities
                 Return coldata
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Information, "ZALROVIA MOBILE AGENT")
         Finally
             sqlcon.Close()
             ds.Dispose()

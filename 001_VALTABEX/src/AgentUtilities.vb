@@ -26,7 +26,7 @@ Partial Public Class AgentUtilities
             Return "Please Specify Agent or Do or CLIA !"
         End If
         ds = DSecond("Distinct(Templatepath),TemplateDS,OptionalPwd", "DbPath", "Flag ='" & Replace(mainflag, "'", "''") & "'")
-        If ds.Tables(0).Rows.Count <> 0 Then
+        If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count <> 0 Then
             For kk As Integer = 0 To ds.Tables(0).Rows.Count - 1
                 If ds.Tables(0).Rows(kk).Item("Templatepath") IsNot DBNull.Value Then
                     If InStr(ds.Tables(0).Rows(kk).Item("Templatepath"), "LIC.mdb", CompareMethod.Text) <> 0 Then
@@ -333,6 +333,7 @@ Partial Public Class AgentUtilities
             fillexcelcombo = tablenames
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "ZALROVIA MOBILE AGENT")
         Finally
             exlaccesscon.Close()
             exlaccesscon.Dispose()
@@ -408,6 +409,7 @@ Partial Public Class AgentUtilities
             End If
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "ZALROVIA MOBILE AGENT")
         Finally
             exlaccesscon.Close()
             exlaccesscon.Dispose()
@@ -480,6 +482,7 @@ Partial Public Class AgentUtilities
             exlda.Fill(exldata)
             Return exldata
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "ZALROVIA MOBILE AGENT")
         Finally
             exlaccesscon.Close()
         End Try
