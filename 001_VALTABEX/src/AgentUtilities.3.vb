@@ -178,18 +178,18 @@ Partial Public Class AgentUtilities
 
             For n = 0 To ds.Tables(0).Rows.Count - 1
 
-                obj.txtfname.text = ds.Tables(0).Rows(n).Item("FirstName")
-                obj.txtlname.text = ds.Tables(0).Rows(n).Item("LastName")
+                obj.txtfname.text = ds.Tables(0).Rows(n).Item("FirstName") & ""
+                obj.txtlname.text = ds.Tables(0).Rows(n).Item("LastName") & ""
                 obj.cmbgroup.text = name
-                obj.txtadd1.text = ds.Tables(0).Rows(n).Item("Address1")
-                obj.txtadd2.text = ds.Tables(0).Rows(n).Item("Address2")
+                obj.txtadd1.text = ds.Tables(0).Rows(n).Item("Address1") & ""
+                obj.txtadd2.text = ds.Tables(0).Rows(n).Item("Address2") & ""
 
-                obj.txtcity.text = ds.Tables(0).Rows(n).Item("City")
-                obj.cmbstate.text = ds.Tables(0).Rows(n).Item("State")
-                obj.txtemail.text = ds.Tables(0).Rows(n).Item("Email")
-                obj.txtdob.text = ds.Tables(0).Rows(n).Item("BIRTHDAY")
-                obj.txtaniv.text = ds.Tables(0).Rows(n).Item("ANIVERSARY")
-                obj.txtmobile.text = ds.Tables(0).Rows(n).Item("MOBILENO")
+                obj.txtcity.text = ds.Tables(0).Rows(n).Item("City") & ""
+                obj.cmbstate.text = ds.Tables(0).Rows(n).Item("State") & ""
+                obj.txtemail.text = ds.Tables(0).Rows(n).Item("Email") & ""
+                obj.txtdob.text = ds.Tables(0).Rows(n).Item("BIRTHDAY") & ""
+                obj.txtaniv.text = ds.Tables(0).Rows(n).Item("ANIVERSARY") & ""
+                obj.txtmobile.text = ds.Tables(0).Rows(n).Item("MOBILENO") & ""
 
             Next
         Catch ex As Exception
@@ -226,6 +226,7 @@ Partial Public Class AgentUtilities
             While dr.Read
                 CATEGORYID = dr.Item(0).ToString
             End While
+            dr.Close()
 
             Insertrec("CATEGORYID,CATEGORYNAME", "MSGCATEGORY", "'" & Val(CATEGORYID) + 1 & "','" & Replace(catname, "'", "''") & "'", "")
         Catch ex As Exception

@@ -38,7 +38,7 @@ Partial Public Class AgentUtilities
             ElseIf Len(mfstr) = 10 Then
                 mfm = mfm + "+91" + mfstr
             Else
-                mfm = mfm + Mobile
+                mfm = mfm + mstr(i)
             End If
         Next
         SuggestMobile = mfm
@@ -86,7 +86,7 @@ Partial Public Class AgentUtilities
         For i = 1 To Len(input_url)
             my_char = Mid(input_url, i, 1)
             If my_char <> Chr(13) And my_char <> Chr(10) Then
-                If InStr(UCase(my_char), "0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZ") = 0 Then
+                If InStr("0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZ", UCase(my_char)) = 0 Then
                     ' The hex code is padded to two digits, e.g. "." (46) gives "%2E" and a tab
                     ' (9) gives "%09".
                     my_char = "%" & Right("0" & Hex(Asc(my_char)), 2)
@@ -144,6 +144,7 @@ Partial Public Class AgentUtilities
                 getapptime = mstr
                 Exit Do
             Loop
+            rd.Close()
         Catch ex As Exception
         End Try
     End Function
@@ -340,6 +341,7 @@ en:
             Do While rd.Read()
                 msgid = rd(0).ToString
             Loop
+            rd.Close()
             msgid = Val(msgid) + 1
             getmsgid = msgid
         Catch ex As Exception
@@ -404,10 +406,8 @@ en:
                         ElseIf ds1.Tables(0).Rows(i)("Payment") = "M" Or ds1.Tables(0).Rows(i)("Payment") = "P" Then
                             dt = DateAdd("m", -1, ds1.Tables(0).Rows(i)("nextprem"))
                         End If
-                        ' The test is on dt before a period is added, so each policy's last stored
-                        ' date is the first due date later than the last one on or before val2.
-                        ' Example: quarterly, nextprem in month 3, val2 in month 8 gives months 3,
-                        ' 6 and 9.
+                        ' A due date later than val2 is not stored. Example: quarterly, nextprem
+                        ' in month 3, val2 in month 8 gives months 3 and 6.
                         While dt <= CDate(val2)
                             ' A policy stops producing dates when dt lands exactly on PremEndDt.
                             If dt = ds1.Tables(0).Rows(i)("PremEndDt") Then
@@ -426,6 +426,10 @@ en:
                                 End If
                                 ' The next period is counted from the due date just stored.
                                 dt = ds2.Tables(0).Rows(j)("DueDate")
+                                If dt > CDate(val2) Then
+                                    ds2.Tables(0).Rows.RemoveAt(j)
+                                    Exit While
+                                End If
                                 j = j + 1
                             End If
                         End While
@@ -464,6 +468,7 @@ exi:
                 excmd1.ExecuteNonQuery()
             Next
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "ZALROVIA MOBILE AGENT")
         End Try
     End Function
     ''' <summary>
