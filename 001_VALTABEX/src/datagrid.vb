@@ -14,9 +14,9 @@ Public Class datagrid
         ' Mouse location is relative to this header cell, so the region is tested from the cell's
         ' own origin.
         Dim rect As New Rectangle(New Point(0, 0), CheckBoxRegion.Size)
-        ' Flips on every click of this header, before the hit test.
-        m_checkAll = Not m_checkAll
+        ' Only a click on the check box flips it.
         If rect.Contains(e.Location) Then
+            m_checkAll = Not m_checkAll
             Me.DataGridView.Invalidate()
         End If
         MyBase.OnMouseClick(e)

@@ -30,8 +30,7 @@ Public Class frmmain
 #End Region
 
     ''' <summary>
-    ''' Set by chkdbpath from the DbPath row whose TemplateId is "1". getpath instead keeps the last
-    ''' row of any id.
+    ''' Set by chkdbpath from the DbPath row whose TemplateId is "1", as getpath sets agentdbpath.
     ''' </summary>
     Dim dbpath As String
 
@@ -319,8 +318,8 @@ Public Class frmmain
 
 
     Public Sub frmmain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Any exception silently skips the remaining steps. If getpath cannot open BMA.mdb, the
-        ' flag below is never set and chkdbpath never fills the agency list.
+        ' Any exception skips the remaining steps and is shown. If getpath cannot open BMA.mdb,
+        ' the flag below is never set and chkdbpath never fills the agency list.
         Try
             getpath()
 
@@ -377,6 +376,7 @@ Public Class frmmain
             chkdbpath()
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "BLISS MOBILE AGENT")
         End Try
     End Sub
 
@@ -392,11 +392,11 @@ Public Class frmmain
         If e.command = "close" Then
             If e.args = "close_win" Then
 
-                ' Clear removes the hosted views from the panel but does not dispose them.
-                If pnp.Controls.Count > 0 Then
-                    pnp.Controls.Clear()
+                ' The hosted views are disposed, which removes them from the panel.
+                While pnp.Controls.Count > 0
+                    pnp.Controls.Item(0).Dispose()
 
-                End If
+                End While
             End If
         End If
     End Sub
@@ -426,10 +426,10 @@ Public Class frmmain
 
         If e.command = "home" Then
             If e.args = "close_win" Then
-                If pnp.Controls.Count > 0 Then
-                    pnp.Controls.Clear()
+                While pnp.Controls.Count > 0
+                    pnp.Controls.Item(0).Dispose()
 
-                End If
+                End While
             End If
         End If
     End Sub
@@ -483,15 +483,16 @@ Public Class frmmain
     End Sub
 #End Region
     ''' <summary>
-    ''' Reads BMA.mdb in the startup folder. With several DbPath rows the last one read wins. With
-    ''' none, agentdbpath keeps its earlier value.
+    ''' Reads BMA.mdb in the startup folder: the DbPath row whose TemplateId is "1", the one that
+    ''' chkdbpath checks. With none, agentdbpath keeps its earlier value.
     ''' </summary>
     Public Sub getpath()
 
         Dim dbConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;" & "Data Source=" & Application.StartupPath() & "\BMA.mdb; " & "Persist Security Info=True;" + "Jet OLEDB:Database Password=YOUR_APP_DB_PASSWORD;")
         dbConnection.Open()
         Dim Command As OleDbCommand
-        Command = New OleDbCommand("select * from DbPath", dbConnection)
+        Command = New OleDbCommand("select * from DbPath WHERE (TemplateId LIKE ?)", dbConnection)
+        Command.Parameters.AddWithValue("@TemplateId", "1")
 
         Dim dr As OleDbDataReader = Command.ExecuteReader
         While dr.Read
@@ -554,8 +555,7 @@ Public Class frmmain
         cl.addforms(muldue)
     End Sub
     Public Sub chkdbpath()
-        ' Errors are swallowed. A failure leaves dbpath, dbpathfound and the combo box as far as
-        ' they got.
+        ' A failure is shown, and leaves dbpath, dbpathfound and the combo box as far as they got.
         Try
 
 
@@ -595,6 +595,7 @@ Public Class frmmain
             dbconn.Close()
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, "BLISS MOBILE AGENT")
         End Try
     End Sub
 
