@@ -36,17 +36,7 @@ namespace CommonFunction
                             if (cursor.GetType(i) == FieldType.Null)
                                 valuePair[cursor.GetColumnName(i)] = "";
                             else if (cursor.GetType(i) == FieldType.Float)
-                            {
-                                try
-                                {
-                                    string DateValue = cursor.GetString(i);
-                                    valuePair[cursor.GetColumnName(i)] = DateTime.Parse(DateValue);
-                                }
-                                catch
-                                {
-                                    valuePair[cursor.GetColumnName(i)] = "";
-                                }
-                            }
+                                valuePair[cursor.GetColumnName(i)] = cursor.GetDouble(i);
                             else
                             {
                                 // Integer columns are read as int here, while the nested reader

@@ -43,9 +43,9 @@ public class CommonFunctionTests
     public void GetDataListGivesOneDictionaryPerRowWithPlainTypes()
     {
         var db = PolicyDb();
-        db.ExecSQL("INSERT INTO POLICIES (POLICY_NO, TERM, NEFT) VALUES ('P-1', 21, NULL), ('P-2', 15, 'Y')");
+        db.ExecSQL("INSERT INTO POLICIES (POLICY_NO, TERM, NEFT, PREMIUM) VALUES ('P-1', 21, NULL, 1234.5), ('P-2', 15, 'Y', 12.5)");
 
-        var rows = new JSONExporter(db).GetDataList("SELECT _ID, POLICY_NO, TERM, NEFT, X'0102' AS SIGN FROM POLICIES ORDER BY _ID");
+        var rows = new JSONExporter(db).GetDataList("SELECT _ID, POLICY_NO, TERM, NEFT, X'0102' AS SIGN, PREMIUM FROM POLICIES ORDER BY _ID");
 
         Assert.Equal(2, rows.Count);
         Assert.Equal(1, rows[0]["_ID"]);
@@ -54,6 +54,7 @@ public class CommonFunctionTests
         Assert.Equal("", rows[0]["NEFT"]);
         Assert.Equal(new byte[] { 1, 2 }, rows[0]["SIGN"]);
         Assert.Equal("Y", rows[1]["NEFT"]);
+        Assert.Equal(new object[] { 1234.5, 12.5 }, rows.Select(r => r["PREMIUM"]));
     }
 
     [Fact]
