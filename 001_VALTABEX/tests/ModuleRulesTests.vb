@@ -35,6 +35,10 @@ Public Class ModuleRulesTests
         Dim fee As LATEFEE = NEWLATEFEE("814", "Y", "20/01/2024", "01/01/2024", "1000")
         Assert.Equal(0, CInt(fee.LateFee_val))
         Assert.Equal(New Date(2024, 1, 31), CDate(fee.ValidUpto))
+        ' Monthly premiums have fifteen days.
+        fee = NEWLATEFEE("814", "M", "16/03/2024", "01/03/2024", "1000")
+        Assert.Equal(0, CInt(fee.LateFee_val))
+        Assert.Equal(New Date(2024, 3, 16), CDate(fee.ValidUpto))
     End Sub
 
     <Fact>
@@ -46,6 +50,14 @@ Public Class ModuleRulesTests
         Assert.Equal(1064.0, CDbl(fee.Total))
         ' Same fee until the rounded month count grows: 8 months 15 days counts as 9.
         Assert.Equal(New Date(2023, 9, 15), CDate(fee.ValidUpto))
+        ' The same where the culture's short date is not dd/MM/yyyy.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Assert.Equal(64.0, CDbl(NEWLATEFEE("814", "Y", "01/09/2023", "01/01/2023", "1000").LateFee_val))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>
@@ -69,9 +81,94 @@ Public Class ModuleRulesTests
         Dim suggested As String = cs.SuggestMobile("0 12345 67890" & vbCrLf & "919876543210,98765-43210")
         Assert.Equal("+911234567890, +919876543210, +919876543210", suggested)
         Assert.True(cs.ValidateMobile(suggested))
+        Assert.Equal("98765, +919876543210", cs.SuggestMobile("98765,9876543210"))
         Assert.False(cs.ValidateMobile("+919876543210,"))
         Assert.False(cs.ValidateMobile("+9198765432"))
         Assert.False(cs.ValidateMobile(" "))
+    End Sub
+
+    <Fact>
+    Public Sub URLEncodeKeepsLettersAndDigits()
+        Assert.Equal("Hi%205%5C%2E", New AgentUtilities().URLEncode("Hi 5."))
+    End Sub
+
+    <Fact>
+    Public Sub CsvColumnsAndDataReadDatedRows()
+        Dim csv As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(csv, "Mobile,Name,DOB" & vbCrLf & "9800000001,Asha,10/03/1980" & vbCrLf & "9800000002,Ravi,25/03/1982,extra" & vbCrLf &
+                             "9800000004,Kiran" & vbCrLf & "9800000003,Meena,15/07/1975" & vbCrLf)
+        Dim saved() As String = {colname, namefield}
+        Try
+            Dim cl As New AgentUtilities
+            Dim cols As Object = Nothing, rows As Object = Nothing
+            colname = "Mobile,DOB"
+            namefield = "DOB"
+            Assert.Empty(ShownMessages(Sub()
+                                           cols = cl.getcsvcolname(csv, ",")
+                                           rows = cl.GetCsvData(csv, ",")
+                                       End Sub))
+            Assert.Equal({"Mobile", "Numeric", "Name", "Text", "DOB", "Date/Time"}, CType(cols, String(,)).Cast(Of String)())
+            Assert.Equal({"9800000001", "10/03/1980", "9800000002", "25/03/1982", "9800000004", Nothing, "9800000003", "15/07/1975"}, CType(rows, String(,)).Cast(Of String)().Take(8))
+        Finally
+            colname = saved(0)
+            namefield = saved(1)
+            IO.File.Delete(csv)
+        End Try
+    End Sub
+
+    ''' <summary>The address book entry's fields, as filleditaddbook fills them.</summary>
+    Public Class AddBookEntry
+        Public txtfname, txtlname, txtadd1, txtadd2, txtcity, txtemail, txtdob, txtaniv, txtmobile As New TextBox
+        Public cmbgroup, cmbstate As New ComboBox
+    End Class
+
+    <Fact>
+    Public Sub AddressBookEntryFillsPastAnEmptyColumn()
+        Dim t As New DataTable
+        For Each c As String In {"FirstName", "LastName", "Address1", "Address2", "City", "State", "Email", "BIRTHDAY", "ANIVERSARY", "MOBILENO"}
+            t.Columns.Add(c)
+        Next
+        t.Rows.Add("Asha", "Rao", "1 Main Rd", DBNull.Value, "Pune", "MH", "a@b.in", "10/03/1980", "20/05/2005", "9800000001")
+        Dim ds As New DataSet
+        ds.Tables.Add(t)
+        Dim entry As Object = New AddBookEntry
+        Call New AgentUtilities().filleditaddbook(entry, ds, "Family")
+        Assert.Equal({"", "Pune", "MH", "9800000001"}, {entry.txtadd2.Text, entry.txtcity.Text, entry.cmbstate.Text, entry.txtmobile.Text})
+    End Sub
+
+    <Fact>
+    Public Sub MessageCategoriesAndIdsLeaveTheConnectionFree()
+        RunJob("ModuleRulesTests.MessageLibrary")
+    End Sub
+
+    Public Shared Sub MessageLibrary()
+        Dim exec = Sub(sql As String)
+                       Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & GetAppPath() & "BMA.mdb"), cmd As New Mono.Data.Sqlite.SqliteCommand(sql, con)
+                           con.Open()
+                           cmd.ExecuteNonQuery()
+                       End Using
+                   End Sub
+        exec("CREATE TABLE MSGCATEGORY (CATEGORYID TEXT, CATEGORYNAME TEXT); CREATE TABLE MESSAGELIB (MESSAGEID TEXT, MESSAGETEXT TEXT, CATEGORYID TEXT)")
+        Try
+            Dim cl As New AgentUtilities
+            cl.insertcategory("Birthday")
+            cl.insertcategory("Renewal")
+            Assert.Equal({"1", "2"}, cl.DSecond("CATEGORYID", "MSGCATEGORY").Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString()))
+            categoryid = "2"
+            Assert.Equal("1", cl.getmsgid())
+            Assert.True(cl.Insertrec("MESSAGEID,MESSAGETEXT,CATEGORYID", "MESSAGELIB", "'1','Many happy returns','2'"))
+        Finally
+            exec("DROP TABLE MSGCATEGORY; DROP TABLE MESSAGELIB")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SettingsUploadThatFailsLeavesTheProgramRunning()
+        Assert.Contains(Returned, RunJob("ModuleRulesTests.Upload"))
+    End Sub
+
+    Public Shared Sub Upload()
+        uploadfile()
     End Sub
 
     <Fact>
@@ -101,7 +198,7 @@ Public Class ModuleRulesTests
         SaveSettings("13.04.26", "R Sharma", "1 Main Rd", "", "", "Pune", "411001", "MH", "M", "01/01/2020", "020", "9876543210", "r@example.com", "UC-1", "RC-1", "SID", "West", "Div 2", "48B", "0123456A")
         SaveSettings("13.04.26", "K Iyer", "1 Main Rd", "", "", "Pune", "411001", "MH", "F", "01/01/2020", "020", "9876543210", "r@example.com", "UC-1", "RC-1", "SID", "West", "Div 2", "48B", "0123456A")
         Dim s As getini = GetSettings()
-        Assert.Equal({"13.04.26", "K Iyer", "Pune", "F", "UC-1", "RC-1", "0123456A"}, {s.version, s.name, s.city, s.sex, s.usercode, s.regcode, s.agcode})
+        Assert.Equal({"13.04.26", "K Iyer", "Pune", "F", "UC-1", "RC-1", "SID", "0123456A"}, {s.version, s.name, s.city, s.sex, s.usercode, s.regcode, s.sid, s.agcode})
         Assert.Equal("48B", regis.ReadINI("SETTINGS", "BRANCH", ini))
         Dim r As getini = ReadSettings(ini)
         Assert.Equal({"K Iyer", "0123456A"}, {r.name, r.agcode})
@@ -125,5 +222,9 @@ Public Class ModuleRulesTests
         Assert.Equal("", cl.configuredata("A"))
         Assert.Equal(file, path)
         Assert.Equal("Please Configure Data Setting !", cl.configuredata("D"))
+        ' A database that cannot be read holds no data setting either.
+        cl.Connection.Close()
+        cl.Connection.ConnectionString = "Data Source=/nonexistent/BMA.mdb"
+        Assert.Equal("Please Configure Data Setting !", cl.configuredata("A"))
     End Sub
 End Class

@@ -29,10 +29,12 @@ Public Module Program
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
         Using p As Process = Process.Start(psi)
-            Dim output As String = p.StandardOutput.ReadToEnd()
+            ' Read on the side, so that a job stuck in a dialog is ended after a minute.
+            Dim output As Threading.Tasks.Task(Of String) = p.StandardOutput.ReadToEndAsync()
             If Not p.WaitForExit(60000) Then p.Kill()
-            Assert.True(p.ExitCode = 0, job & " failed:" & vbLf & output)
-            Return output
+            p.WaitForExit()
+            Assert.True(p.ExitCode = 0, job & " failed:" & vbLf & output.Result)
+            Return output.Result
         End Using
     End Function
 
@@ -65,6 +67,24 @@ Public Module Fixtures
             Next
         End Using
     End Sub
+
+    ''' <summary>Runs act and returns the texts of the message boxes it showed, closing each.</summary>
+    Public Function ShownMessages(ByVal act As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                    If f.GetType().Name = "MessageBoxForm" Then
+                                        texts.Add(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
+                                        f.Close()
+                                    End If
+                                Next
+                            End Sub
+        tm.Start()
+        act()
+        tm.Stop()
+        Return texts
+    End Function
 
     ''' <summary>A small agent data file with two agencies in AGMAST; returns its path.</summary>
     Public Function MakeAgentFile() As String

@@ -173,8 +173,9 @@ Public Class SettingsTests
         Dim clickAt = Sub(x As Integer) GetType(DataGridViewCell).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(header, {New DataGridViewCellMouseEventArgs(0, -1, x, 5, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))})
         clickAt(5)
         Assert.Equal({True, 1}, {header.m_checkAll, whole})
+        ' A click beside the box (to sort, say) leaves it as it is.
         clickAt(100)
-        Assert.Equal({False, 1}, {header.m_checkAll, whole})
+        Assert.Equal({True, 1}, {header.m_checkAll, whole})
         f.Close()
     End Sub
 End Class

@@ -108,7 +108,8 @@ Public Class StartTests
         regis.WriteINI("SETTINGS", "Branch", "48B", ini)
         If data = "agent file" Then
             regis.WriteINI("SETTINGS", "CPID", "CP-1001", ini)
-            SetDbPath({"1", MakeAgentFile(), "A"})
+            ' The agencies come from the id-1 row's file, the one that is checked, whatever follows it.
+            SetDbPath({"1", MakeAgentFile(), "A"}, {"2", "/nonexistent/LicDO.mdb", "D"})
         Else
             SetDbPath({"1", "/nonexistent/LIC.mdb", "A"})
         End If
@@ -128,6 +129,26 @@ Public Class StartTests
             Assert.Equal("", main.lblcpid.Text)
             Assert.Equal({"Select Agency", "ALL"}, main.ComboBox1.Items.Cast(Of String)())
         End If
+    End Sub
+
+    <Fact>
+    Public Sub MainWindowTellsWhyItCouldNotLoad()
+        RunJob("StartTests.MainWindowWithoutItsDatabase")
+    End Sub
+
+    Public Shared Sub MainWindowWithoutItsDatabase()
+        Dim bma As String = GetAppPath() & "BMA.mdb"
+        IO.File.Move(bma, bma & ".away")
+        Try
+            Dim main As New frmmain
+            Dim shown As List(Of String) = ShownMessages(Sub()
+                                                             main.Show()
+                                                             Pump()
+                                                         End Sub)
+            Assert.Contains("BMA.mdb", Assert.Single(shown))
+        Finally
+            IO.File.Move(bma & ".away", bma)
+        End Try
     End Sub
 
     <Fact>

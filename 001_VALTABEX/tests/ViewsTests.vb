@@ -29,6 +29,7 @@ Public Class ViewsTests
     <InlineData("Mulduelist")>
     <InlineData("AgencyFilter")>
     <InlineData("Gates")>
+    <InlineData("Templates")>
     Public Sub ViewListsTheAgentsData(ByVal job As String)
         RunJob("ViewsTests." & job)
     End Sub
@@ -171,11 +172,16 @@ Public Class ViewsTests
         Dim dv As DataView = Show(Open(main.Button11), #5/1/2030#, #5/31/2030#)
         Assert.Equal({"ASHA RAO", "RAVI RAO"}, Col(dv, "Name of Client"))
         Assert.Equal({"20/05", "28/05"}, Col(dv, "Marriage Date"))
+        ' A range across a month end.
+        Assert.Equal({"MEENA DAS", "RAVI RAO"}, Col(Show(Open(main.Button11), #5/25/2030#, #11/5/2030#), "Name of Client").OrderBy(Function(n) n))
     End Sub
 
     Public Shared Sub Birthday()
         Start()
         Assert.Equal({"ASHA RAO", "RAVI RAO"}, Col(Show(Open(main.Button12), #3/1/2030#, #3/31/2030#), "Name of Client"))
+        ' Ranges across a month end and across the year end.
+        Assert.Equal({"RAVI RAO"}, Col(Show(Open(main.Button12), #3/20/2030#, #4/5/2030#), "Name of Client"))
+        Assert.Equal({"ASHA RAO"}, Col(Show(Open(main.Button12), #12/20/2030#, #3/15/2031#), "Name of Client"))
     End Sub
 
     ''' <summary>A quarterly policy is due every three months from its next premium.</summary>
@@ -186,6 +192,11 @@ Public Class ViewsTests
         Assert.Equal({"10/04/2030", "10/07/2030", "10/10/2030"}, Col(dv, "duedate").Select(Function(s) CDate(s).ToString("dd/MM/yyyy")).ToArray())
         ' Premiums paid in advance (due on or before ADVPREM) are marked.
         Assert.Equal({"900 (A)", "900 (A)", "900"}, Col(dv, "premium"))
+        ' No due date past the range is kept.
+        Using con As New SqliteConnection("Data Source=" & agentfile), cmd As New SqliteCommand("select count(*) from MULTIPLEDUE where DUEDATE > '2030-12-31 23:59:59'", con)
+            con.Open()
+            Assert.Equal(0L, cmd.ExecuteScalar())
+        End Using
     End Sub
 
     Public Shared Sub AgencyFilter()
@@ -198,21 +209,42 @@ Public Class ViewsTests
 
     ''' <summary>Clicks b and returns the text of the message box it shows, closing the box.</summary>
     Shared Function MessageOf(ByVal b As Button) As String
-        Dim text As String = Nothing
-        Dim tm As New Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-                                    If f.GetType().Name = "MessageBoxForm" Then
-                                        text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
-                                        f.Close()
-                                    End If
-                                Next
-                            End Sub
-        tm.Start()
-        b.PerformClick()
-        tm.Stop()
-        Return text
+        Return ShownMessages(Sub() b.PerformClick()).LastOrDefault()
     End Function
+
+    ''' <summary>
+    ''' The other template readers (message lists and custom messages) on the same data: birthdays
+    ''' across a month end, and the investments with this month's family ones; a failure is shown.
+    ''' </summary>
+    Public Shared Sub Templates()
+        Start()
+        Dim cl As New AgentUtilities
+        Dim run = Function(id As Integer, custom As Boolean) As String()
+                      Dim ds As DataSet = cl.DSecond("*", "TEMPLATE", "TemplateID=" & id)
+                      ds.Tables(0).Columns.Add("Custom")
+                      ds.Tables(0).Rows(0)("TemplatePath") = agentfile
+                      ds.Tables(0).Rows(0)("OptionalPWD") = ""
+                      ds.Tables(0).Rows(0)("MobileField") = "MOBILENO"
+                      ds.Tables(0).Rows(0)("Custom") = "MOBILENO"
+                      templateid_val = id
+                      Dim result As Array = Nothing
+                      Assert.Empty(ShownMessages(Sub() result = If(custom, cl.getcusttemplatedata(ds, "Access"), cl.gettemplatedata(ds, "Access"))))
+                      Return result.Cast(Of String)().ToArray()
+                  End Function
+        For Each custom In {False, True}
+            fromduedate = "20/03/2030"
+            toduedate = "05/04/2030"
+            Assert.Equal({"9800000002"}, run(7, custom))
+            fromduedate = "01/01/2031"
+            toduedate = "31/12/2031"
+            Assert.Equal({"9800000003", "9800000001", "9800000002"}, run(8, custom))
+        Next
+        Dim bad As New DataSet
+        bad.Tables.Add().Rows.Add()
+        Assert.Single(ShownMessages(Sub() cl.gettemplatedata(bad, "Access")))
+        Assert.Single(ShownMessages(Sub() cl.getcusttemplatedata(bad, "Access")))
+        Assert.Single(ShownMessages(Sub() cl.gettemplatedata_preview(bad, "Access")))
+    End Sub
 
     Public Shared Sub Gates()
         Start()
