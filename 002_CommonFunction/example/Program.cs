@@ -1,4 +1,4 @@
-// Runs jobs 1 to 5 of 002_CommonFunction on data it makes and prints what came back.
+// Runs the library's parcel, export and plan-rule calls on data it makes and prints what came back.
 using System;
 using System.Collections.Generic;
 using System.IO;

@@ -59,10 +59,10 @@ namespace CommonFunction
         [Java.Interop.ExportField("CREATOR")]
         public static GenericParcelableCreator<CommisionSerializecs> GetCreator()
         {
-            return ICreator;
+            return Creator;
         }
 
-        static readonly GenericParcelableCreator<CommisionSerializecs> ICreator =
+        static readonly GenericParcelableCreator<CommisionSerializecs> Creator =
             new GenericParcelableCreator<CommisionSerializecs>((parcel) => new CommisionSerializecs(parcel));
     }
 }

@@ -11,16 +11,16 @@ namespace CommonFunction
     /// </summary>
     public class GenericParcelableCreator<T> : Java.Lang.Object, IParcelableCreator where T : Java.Lang.Object, new()
     {
-        readonly Func<Parcel, T> CreateFunctions;
+        readonly Func<Parcel, T> CreateFromParcelFunc;
 
         public GenericParcelableCreator(Func<Parcel, T> createFromParcelFunc)
         {
-            this.CreateFunctions= createFromParcelFunc;
+            this.CreateFromParcelFunc= createFromParcelFunc;
         }
 
         public Java.Lang.Object CreateFromParcel(Parcel parcel)
         {
-            return CreateFunctions(parcel);
+            return CreateFromParcelFunc(parcel);
         }
 
         /// <summary>
