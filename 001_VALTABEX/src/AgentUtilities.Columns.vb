@@ -194,8 +194,8 @@ Partial Public Class AgentUtilities
     End Function
 
     Public Function GetCsvData(ByVal Input As String, ByVal seperator As String)
-        Dim caI, gvI, k As Integer
-        Dim tem(), variable(), tbl(), headers(), csvdata As String
+        Dim i, ck, k As Integer
+        Dim fields(), variable(), tbl(), headers(), csvdata As String
         Dim rowdata(,) As String
         Dim textstr As String = ""
         csvdata = ""
@@ -214,20 +214,20 @@ Partial Public Class AgentUtilities
             csvdata = tbl(0)
             headers = csvdata.Split(seperator)
 
-            For caI = 0 To headers.Length - 1
+            For i = 0 To headers.Length - 1
 
-                If headers(caI) = variable(0) Then
+                If headers(i) = variable(0) Then
 
-                    gvI = caI
+                    ck = i
                     Exit For
                 End If
             Next
-            For caI = 0 To headers.Length - 1
+            For i = 0 To headers.Length - 1
 
                 If namefield <> "" Then
-                    If headers(caI) = variable(1) Then
+                    If headers(i) = variable(1) Then
 
-                        k = caI
+                        k = i
                         Exit For
                     End If
                 End If
@@ -237,14 +237,14 @@ Partial Public Class AgentUtilities
             For j As Integer = 1 To UBound(tbl)
                 csvdata = tbl(j)
 
-                tem = csvdata.Split(seperator)
+                fields = csvdata.Split(seperator)
 
                 'insert data to rowdata
-                If tem.Length > gvI Then
-                    If Not (tem(gvI).Equals("")) Then
-                        rowdata(rowIndex, 0) = IIf(tem(gvI).Equals(""), "", tem(gvI))
-                        If tem.Length > k And namefield <> "" Then
-                            rowdata(rowIndex, 1) = IIf(tem(k).Equals(""), "", tem(k))
+                If fields.Length > ck Then
+                    If Not (fields(ck).Equals("")) Then
+                        rowdata(rowIndex, 0) = IIf(fields(ck).Equals(""), "", fields(ck))
+                        If fields.Length > k And namefield <> "" Then
+                            rowdata(rowIndex, 1) = IIf(fields(k).Equals(""), "", fields(k))
                         End If
                         rowIndex = rowIndex + 1
                     End If

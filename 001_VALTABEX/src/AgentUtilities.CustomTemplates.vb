@@ -9,7 +9,7 @@ Partial Public Class AgentUtilities
         Dim str2 As String = ""
         str1 = ""
         Dim i As Integer
-        Dim objSTR1 As Module1.LATEFEE
+        Dim fee As Module1.LATEFEE
         Try
             path = ds.Tables(0).Rows(0).Item("TemplatePath")
             If templateid_val = 1 Then
@@ -103,9 +103,9 @@ Partial Public Class AgentUtilities
                         ds1.Tables(0).Columns.Add("LateFee", System.Type.GetType("System.String"))
                         ds1.Tables(0).Columns.Add("ValidUpto", System.Type.GetType("System.DateTime"))
                         For i = 0 To ds1.Tables(0).Rows.Count - 1
-                            objSTR1 = NEWLATEFEE(ds1.Tables(0).Rows(i)("plan").ToString(), ds1.Tables(0).Rows(i)("payment").ToString(), Date.Today.Date.ToShortDateString, CDate(ds1.Tables(0).Rows(i).Item("NEXTPREM")).Date.ToShortDateString, ds1.Tables(0).Rows(i).Item("premium").ToString())
-                            ds1.Tables(0).Rows(i).Item("LateFee") = objSTR1.LateFee_val
-                            ds1.Tables(0).Rows(i).Item("ValidUpto") = objSTR1.ValidUpto
+                            fee = NEWLATEFEE(ds1.Tables(0).Rows(i)("plan").ToString(), ds1.Tables(0).Rows(i)("payment").ToString(), Date.Today.Date.ToShortDateString, CDate(ds1.Tables(0).Rows(i).Item("NEXTPREM")).Date.ToShortDateString, ds1.Tables(0).Rows(i).Item("premium").ToString())
+                            ds1.Tables(0).Rows(i).Item("LateFee") = fee.LateFee_val
+                            ds1.Tables(0).Rows(i).Item("ValidUpto") = fee.ValidUpto
                         Next
                     End If
                 End If

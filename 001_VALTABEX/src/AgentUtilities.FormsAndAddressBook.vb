@@ -307,12 +307,11 @@ Partial Public Class AgentUtilities
 
         Try
 
-            Dim req As String = URL
             Dim request As HttpWebRequest
             Dim response As HttpWebResponse
             Dim sr As StreamReader
             Dim returnstr As String
-            request = DirectCast(WebRequest.Create(req), HttpWebRequest)
+            request = DirectCast(WebRequest.Create(URL), HttpWebRequest)
             response = DirectCast(request.GetResponse(), HttpWebResponse)
             sr = New StreamReader(response.GetResponseStream())
             returnstr = sr.ReadToEnd()

@@ -85,14 +85,14 @@ Partial Public Class AgentUtilities
         input_url = input_url.Replace("%", "vbPr")
         For i = 1 To Len(input_url)
             my_char = Mid(input_url, i, 1)
-            If my_char <> Chr(13) And my_char <> Chr(10) Then
+            If my_char <> vbCr And my_char <> vbLf Then
                 If InStr("0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZ", UCase(my_char)) = 0 Then
                     ' The hex code is padded to two digits, e.g. "." (46) gives "%2E" and a tab
                     ' (9) gives "%09".
                     my_char = "%" & Right("0" & Hex(Asc(my_char)), 2)
                 End If
             Else
-                my_char = IIf(my_char = Chr(10), "vbLf", "")
+                my_char = IIf(my_char = vbLf, "vbLf", "")
             End If
             my_str = my_str & my_char
         Next

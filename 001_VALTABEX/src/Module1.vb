@@ -147,8 +147,8 @@ Module Module1
     Public capporgyeval As Double
     Public capporgxeula As Double
     Public capporgyeula As Double
-    Public CaptureOriginalImportMsgX As Double
-    Public CaptureOriginalImportMsgY As Double
+    Public CurrentImportMsgX As Double
+    Public CurrentImportMsgY As Double
     Public capporgxconcptquot As Double
     Public capporgyconcptquot As Double
     Public capporgxeulaploc As Double
@@ -159,8 +159,8 @@ Module Module1
     Public capporgyreg As Double
     Public cappmainflx As Double
     Public cappmainfly As Double
-    Public CapturePnpX As Double
-    Public capppnpy As Double
+    Public CurrentPnpX As Double
+    Public CurrentPnpY As Double
     Public xratio As Double
     Public yratio As Double
     Public finalratio As Double
@@ -503,9 +503,7 @@ Module Module1
 
 
     Public Function GetAppPath() As String
-        Dim dname As String
-        dname = AppDomain.CurrentDomain.BaseDirectory
-        Return dname
+        Return AppDomain.CurrentDomain.BaseDirectory
 
     End Function
 

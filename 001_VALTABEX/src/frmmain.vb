@@ -563,15 +563,15 @@ Public Class frmmain
 
             ' OleDb binds ? by position, so the parameter name is ignored and order matters. With
             ' no wildcard in "1", LIKE matches only the exact text "1".
-            Dim comser As New OleDbCommand("SELECT TemplatePath FROM DbPath WHERE (TemplateId LIKE ?)", dbconn)
-            comser.Parameters.AddWithValue("@TemplateId", "1")
+            Dim Command As New OleDbCommand("SELECT TemplatePath FROM DbPath WHERE (TemplateId LIKE ?)", dbconn)
+            Command.Parameters.AddWithValue("@TemplateId", "1")
 
             dbconn.Open()
 
             Dim cmd As New OleDbCommand
 
 
-            Using rea As OleDbDataReader = comser.ExecuteReader
+            Using rea As OleDbDataReader = Command.ExecuteReader
 
 
                 While rea.Read
