@@ -2,7 +2,7 @@ Imports System.Net
 Imports System.Net.Sockets
 Imports VALTABEX.My
 
-''' <summary>Issue 6: data setting, registration, registration update, the toolbar and the check-all
+''' <summary>Data setting, registration, registration update, the toolbar and the check-all
 ''' header. Each job runs in a process of the program's kind (see Program).</summary>
 Public Class SettingsTests
 

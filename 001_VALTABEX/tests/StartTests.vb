@@ -1,6 +1,7 @@
 Imports VALTABEX.My
 
-''' <summary>Jobs 1-4 of issue 4: each runs in the program's own kind of process (see Program).</summary>
+''' <summary>Evaluation screen, agreement, main window and agency choice: each runs in the program's own
+''' kind of process (see Program).</summary>
 Public Class StartTests
 
     <Fact>

@@ -5,7 +5,7 @@ Imports VALTABEX.Module1
 Imports VALTABEX.My
 
 ''' <summary>
-''' Issue 5: the list views, each opened as frmmain opens it (its button, both checks included) in a
+''' The list views, each opened as frmmain opens it (its button, both checks included) in a
 ''' job of its own (see Program) on a small agent data file made from LIC.sql. Dates far ahead fix
 ''' the ranges; the outstanding and lapsed rows are counted back from today, as those lists are.
 ''' </summary>
